@@ -1,0 +1,52 @@
+Partial Class Start
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tsslTime As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tsslTraderStat As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tsslLastMsg As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tsslSession As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents CascadeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TileVerticalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TileHorizontalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtExchMsg As System.Windows.Forms.TextBox
+    Friend WithEvents MnuRepPendOrd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRepPendInstOrd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRepRetOrd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRepRetInstOrd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRepTradeBook As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator21 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuRepSubmittedOrd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRepSubErrorRect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRepPositionTransfer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator22 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuRepMarginColreporting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRepCollStatus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator23 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RepClientwisePositionToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RepMemberOrderToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RepTMTradesToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RepMemberTradesToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RepGroupTradesToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuProdMasterToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RepSeriesMasterToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RepInstMasterToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RepMarketSummaryToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RepPendSessionTMToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RepExchangeCalToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RepSingleQueryToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator20 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DefaultSToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Process1 As System.Diagnostics.Process
+    Friend WithEvents RemoveSeriesFilterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator24 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents FiredAlertsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContentsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents KeyboardShortcutsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator25 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AboutIXTAVELTraderWrokstationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class
