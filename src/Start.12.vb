@@ -5,10 +5,6 @@ Imports NORRANOR.Utility
 
 Partial Public Class Start
     Inherits System.Windows.Forms.Form
-    ''' <summary>
-    ''' Win32 Beep: frequency in hertz, duration in milliseconds.
-    ''' </summary>
-    Public Declare Unicode Function aBeep Lib "KERNEL32.DLL" Alias "Beep" (ByVal dwFreq As Integer, ByVal dwDuration As Integer) As Boolean
 
     ''' <summary>
     ''' Order windows are found by form Name, so a renamed window is skipped. Always returns True.
