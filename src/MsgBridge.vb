@@ -151,7 +151,11 @@ Public Class MsgBridge
                 PostFetchArr.CQ_Append(IPDAT, IPDAT.GetLength(0))
             End If
 
-            ALOStartTime = Now
+            Start.ALOStartTime = Now
+            ' The size comes from the packet at the head of the queue (peeked). The chunk just
+            ' fetched is Nothing when nothing new came in, and is not the head while an earlier
+            ' packet of a multi-packet read is still queued.
+            IPDAT = PostFetchArr.CQ_Fetch(8, True)
             SHLen = GetNumber(IPDAT, 0, 4)
 
             If SHLen = 1501 Or SHLen = 1502 Or SHLen = 1503 Or SHLen = 1504 Or SHLen = 2501 Or SHLen = 2502 Or SHLen = 2503 Or SHLen = 2530 _
@@ -218,7 +222,8 @@ Public Class MsgBridge
                     End If
                 End If
             Else
-                MsgArr = PostFetchArr.CQ_Fetch(PostFetchArr.CQ_Length, False)
+                ' A packet not yet wholly queued stays there; the next arrival restarts this loop.
+                Exit Do
             End If
 
             QPtr = ConnNIML_TCP.FetchData(IPDAT, 0)
@@ -283,44 +288,6 @@ Public Class MsgBridge
 
         UDP_MsgRecBusyFlag = False
     End Sub
-
-    Public Function GetNumberLE(ByVal ByteArr() As Byte, ByVal ByteArrIndex As Integer, ByVal NoBytes As Integer) As Integer
-        Dim Num As Integer = 0
-        Dim j As Integer
-
-        If ByteArr.Length < ByteArrIndex + NoBytes Then
-            GetNumberLE = 0
-            Exit Function
-        End If
-
-        Try
-            For j = ByteArrIndex To ByteArrIndex + NoBytes - 1
-                Num = CInt(Num + ByteArr(j) * (2 ^ ((j - ByteArrIndex) * 8)))
-            Next
-        Catch ex As Exception
-            Num = 0
-        End Try
-        GetNumberLE = Num
-    End Function
-
-    Public Function GetNumber(ByVal ByteArr() As Byte, ByVal ByteArrIndex As Integer, ByVal NoBytes As Integer) As Integer
-
-        If ByteArr.Length < ByteArrIndex + NoBytes Then
-            GetNumber = 0
-            Exit Function
-        End If
-
-        Try
-            If NoBytes = 2 Then
-                GetNumber = BitConverter.ToInt16(ByteArr, ByteArrIndex)
-            Else
-                GetNumber = BitConverter.ToInt32(ByteArr, ByteArrIndex)
-            End If
-        Catch ex As Exception
-            GetNumber = 0
-        End Try
-        Exit Function
-    End Function
 
     Public Function DispatchMsg(ByVal SendArr() As Byte, ByVal MsgId As Integer, ByVal MsgReplyId As Integer, ByVal MsgFormObj As System.Windows.Forms.Form, Optional ByVal ARFlag As Boolean = True, Optional ByVal EncryptFlag As Boolean = True) As Integer
         Dim RetValue As Integer

@@ -542,7 +542,7 @@ Partial Public Class Start
         PrintTradeOnlineToolStripMenuItem.Checked = ToolStripButton1.Checked
     End Sub
 
-    Private Sub PrintTradeOnlineToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PrintTradeOnlineToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintTradeOnlineToolStripMenuItem.Click
         ' The menu item's own tick is flipped first. The button then copies it, and that raises
         ' the handler above with the same value.
         PrintTradeOnlineToolStripMenuItem.Checked = Not PrintTradeOnlineToolStripMenuItem.Checked

@@ -130,7 +130,7 @@ Partial Public Class Start
         rStrm.Close()
 
     End Function
-    Private Sub UMSFetchTimer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub UMSFetchTimer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles UMSFetchTimer1.Tick
         Dim TransCode, ExpType As Integer
         Dim ByteArr(), NetCondByteArr() As Byte
         Dim NewsHLNStr As String

@@ -45,7 +45,7 @@ Partial Public Class Start
     ''' then switches to one-minute ticks. For example, an interval of 23000 ms adds 23 seconds, and
     ''' every later tick adds one minute.
     ''' </summary>
-    Private Sub tmrServerTime_Tick(sender As Object, e As EventArgs)
+    Private Sub tmrServerTime_Tick(sender As Object, e As EventArgs) Handles tmrServerTime.Tick
         Dim Q_Timer As Double = tmrServerTime.Interval
         If Not (Q_Timer = 60000) Then
             Q_Timer = Q_Timer / 1000
@@ -215,7 +215,7 @@ Partial Public Class Start
 
     End Sub
 
-    Private Sub TMsUtilizationToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub TMsUtilizationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TMsUtilizationToolStripMenuItem.Click
         frmQR_TMLimitUtilization.MdiParent = Me
         PictureBox1.SendToBack()
         frmQR_TMLimitUtilization.BringToFront()
@@ -227,7 +227,7 @@ Partial Public Class Start
 
     End Sub
 
-    Private Sub FundUtilizationToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub FundUtilizationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FundUtilizationToolStripMenuItem.Click
         frmQR_FundUtilization.MdiParent = Me
         PictureBox1.SendToBack()
         frmQR_FundUtilization.BringToFront()
@@ -238,7 +238,7 @@ Partial Public Class Start
 
     End Sub
 
-    Private Sub BDRUtilizationToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub BDRUtilizationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BDRUtilizationToolStripMenuItem.Click
         frmQR_BDRUtilization.MdiParent = Me
         PictureBox1.SendToBack()
         frmQR_BDRUtilization.BringToFront()
@@ -249,7 +249,7 @@ Partial Public Class Start
 
     End Sub
 
-    Private Sub UnderlyingAssetMasterToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub UnderlyingAssetMasterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UnderlyingAssetMasterToolStripMenuItem.Click
 
         frmQR_UnderlyingAssetMaster.MdiParent = Me
         PictureBox1.SendToBack()
@@ -266,7 +266,7 @@ Partial Public Class Start
 
     End Sub
 
-    Private Sub tsbOrderBook_Returned_Click(sender As Object, e As EventArgs)
+    Private Sub tsbOrderBook_Returned_Click(sender As Object, e As EventArgs) Handles tsbOrderBook_Returned.Click
 
         RetToolStripMenuItem_Click(sender, e)
 

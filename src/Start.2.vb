@@ -374,7 +374,7 @@ Partial Public Class Start
     ''' <summary>
     ''' Opens the same window as the menu item.
     ''' </summary>
-    Private Sub tsbOrderBook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbOrderBook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbOrderBook.Click
         PendingOrderToolStripMenuItem_Click(sender, e)
     End Sub
 
@@ -404,7 +404,7 @@ Partial Public Class Start
         frmChangePW.StartPosition = FormStartPosition.CenterScreen
         frmChangePW.ShowDialog()
     End Sub
-    Private Sub tsbTradeBook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbTradeBook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbTradeBook.Click
         TradeToolStripMenuItem_Click(sender, e)
     End Sub
 

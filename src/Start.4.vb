@@ -178,7 +178,7 @@ Partial Public Class Start
                             " OrderId: " + Encoding.UTF8.GetString(ReplyArr, 238, 25).Trim()
 
 
-                    ' Forced logout. Code 1601 repeats the same steps, so change both together.
+                    ' Forced logout. Code 1601 does the same.
                     Case 7501
                         MessageHead = "I"
                         UpdatePosn = False
@@ -187,37 +187,7 @@ Partial Public Class Start
                         ' This box is modal, so the rest of the teardown waits until the user
                         ' dismisses it.
                         MsgBox(LogMsg, MsgBoxStyle.Critical, "Forced Logout")
-
-                        LogOnStatus = eLogOnStatus.LOGGED_OUT
-                        Init.TraderStatus = "N"
-                        UpdtTraderStatus()
-                        Me.Text = "iMINT Prime ver. " & Init.VersionId & " - IIBX Market Integrated Trading Terminal for SPOT" & Init.BetaStr
-
-                        Utility.ChangeLogOnStat(True)
-
-                        Dim ChildForm As Form
-                        ' The layout is saved while the MDI children are still open, before the
-                        ' loop below closes them.
-                        Call SaveLayoutToFile()
-                        ' MdiChildren returns an array, so closing forms inside this loop does not
-                        ' change what is being iterated.
-                        For Each ChildForm In Me.MdiChildren
-                            ChildForm.Close()
-                        Next
-                        Call SetMenuOption(False)
-                        DownloadFlag = False
-
-                        TheKey = 0
-
-                        NIML_MsgBridge.StopMsgBridge()
-                        NIML_MsgBridge.DisConnectAll()
-
-                        ConnStatus = eConnStatus.NO_STATUS
-                        UpdtConnStatus()
-                        tsslSession.Text = "N/A"
-                        tsslTime.Text = "00:00"
-
-                        DefaultSToolStripMenuItem.Enabled = True
+                        Call LogOutTeardown()
 
                     Case 7502
                         Dim ReplyQty As Integer
@@ -578,34 +548,7 @@ Partial Public Class Start
 
                         LogMsg = "You have been logged out from the System"
                         MsgBox(LogMsg, MsgBoxStyle.Critical, "Forced Logout")
-
-                        LogOnStatus = eLogOnStatus.LOGGED_OUT
-                        Init.TraderStatus = "N"
-                        UpdtTraderStatus()
-                        Me.Text = "iMINT Prime ver. " & Init.VersionId & " - IIBX Market Integrated Trading Terminal for SPOT" & Init.BetaStr
-
-                        Utility.ChangeLogOnStat(True)
-
-                        ' This is the same teardown as 7501; keep the two in step.
-                        Dim ChildForm As Form
-                        Call SaveLayoutToFile()
-                        For Each ChildForm In Me.MdiChildren
-                            ChildForm.Close()
-                        Next
-                        Call SetMenuOption(False)
-                        DownloadFlag = False
-
-                        TheKey = 0
-
-                        NIML_MsgBridge.StopMsgBridge()
-                        NIML_MsgBridge.DisConnectAll()
-
-                        ConnStatus = eConnStatus.NO_STATUS
-                        UpdtConnStatus()
-                        tsslSession.Text = "N/A"
-                        tsslTime.Text = "00:00"
-
-                        DefaultSToolStripMenuItem.Enabled = True
+                        Call LogOutTeardown()
 
                     Case 1602
                         Dim ReplyQty As Integer
@@ -1133,6 +1076,42 @@ Partial Public Class Start
             UMSFetchTimer.Enabled = True
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Ends the session on this side: used by the forced log-out (7501, 1601) and by frmLogOff.
+    ''' </summary>
+    Public Sub LogOutTeardown()
+        LogOnStatus = eLogOnStatus.LOGGED_OUT
+        Init.TraderStatus = "N"
+        UpdtTraderStatus()
+        Me.Text = "iMINT Prime ver. " & Init.VersionId & " - IIBX Market Integrated Trading Terminal for SPOT" & Init.BetaStr
+
+        Utility.ChangeLogOnStat(True)
+
+        Dim ChildForm As Form
+        ' The layout is saved while the MDI children are still open, before the loop below
+        ' closes them.
+        Call SaveLayoutToFile()
+        ' MdiChildren returns an array, so closing forms inside this loop does not change what is
+        ' being iterated.
+        For Each ChildForm In Me.MdiChildren
+            ChildForm.Close()
+        Next
+        Call SetMenuOption(False)
+        DownloadFlag = False
+
+        TheKey = 0
+
+        NIML_MsgBridge.StopMsgBridge()
+        NIML_MsgBridge.DisConnectAll()
+
+        ConnStatus = eConnStatus.NO_STATUS
+        UpdtConnStatus()
+        tsslSession.Text = "N/A"
+        tsslTime.Text = "00:00"
+
+        DefaultSToolStripMenuItem.Enabled = True
     End Sub
 
 

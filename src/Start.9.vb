@@ -3,7 +3,7 @@ Partial Public Class Start
 
 #Region " Menu Handlers "
 
-    Private Sub ToolStripDropDownButton1_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStripDropDownButton1.DropDownItemClicked
+    Friend Sub ToolStripDropDownButton1_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ToolStripDropDownButton1.DropDownItemClicked
         Dim md As New Utility.MarketWatchSettings
         Dim mw As Utility.MWClass
         Dim nam As String

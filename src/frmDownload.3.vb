@@ -288,7 +288,7 @@ Partial Public Class frmDownload
 
     End Sub
 
-    Private Sub UpdateMktBBO_L2Feed(ByRef BBODetArr() As Byte)
+    Friend Shared Sub UpdateMktBBO_L2Feed(ByRef BBODetArr() As Byte)
         Dim SeriesID As Integer
         Dim CtrWin As Integer
         Dim loop1 As Integer

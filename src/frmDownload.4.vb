@@ -22,7 +22,7 @@ Partial Public Class frmDownload
         ' (3007 → 3507).
         CurrReq = 3507
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label9.ForeColor = Color.Gold
         lblNews.BackColor = Color.Yellow
         lblNews.Refresh()
@@ -31,7 +31,7 @@ Partial Public Class frmDownload
         ' Cleared before dispatch so that an empty SocketRcvArr after the wait means no reply to
         ' this request, not data left from an earlier one.
         ReDim SocketRcvArr(-1)
-        Sent = MITAREN_MsgBridge.DispatchMsg(SendArr, 3007, 3507, Me, False, True)
+        Sent = NIML_MsgBridge.DispatchMsg(SendArr, 3007, 3507, Me, False, True)
         ' Only a complete send starts the wait; a short count goes straight to the red error
         ' state.
         If Sent = SendArr.Length Then
@@ -64,7 +64,7 @@ Partial Public Class frmDownload
             ' are replaced.
             RepArr = SocketRcvArr
             RecvBool = CBool(IIf(RepArr.Length = 0, False, True))
-            MITAREN_MsgBridge.RemoveMsgNode(3507)
+            NIML_MsgBridge.RemoveMsgNode(3507)
             If RecvBool = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RepArr) = eFBStatus.eFBStatus_Success Then
                     If RecvBool = True Then saveNews(RepArr)
@@ -103,7 +103,7 @@ Partial Public Class frmDownload
         Label9.ForeColor = Color.WhiteSmoke
         ' Every path that does not throw reaches this line, so the route registered above does not
         ' outlive the call.
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     ''' <summary>
@@ -167,14 +167,14 @@ Partial Public Class frmDownload
         UMSRouteObj = New UMSRoute
         CurrReq = 1580
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label11.ForeColor = Color.Gold
         lblAdminSett.BackColor = Color.Yellow
         lblAdminSett.Refresh()
         SendArr = GetSendArr(1480)
         Me.Tag = New Button
         ReDim SocketRcvArr(-1)
-        Sent = MITAREN_MsgBridge.DispatchMsg(SendArr, 1480, 1580, Me, False, True)
+        Sent = NIML_MsgBridge.DispatchMsg(SendArr, 1480, 1580, Me, False, True)
         If Sent = SendArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning, "Get Admin Settings Query Sent, Waiting for Reply !")
             ExitFlag = False
@@ -196,7 +196,7 @@ Partial Public Class frmDownload
             End While
             RepArr = SocketRcvArr
             RecvBool = CBool(IIf(RepArr.Length = 0, False, True))
-            MITAREN_MsgBridge.RemoveMsgNode(1580)
+            NIML_MsgBridge.RemoveMsgNode(1580)
             If RecvBool = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RepArr) = eFBStatus.eFBStatus_Success Then
                     If RecvBool = True Then saveAdminSett(RepArr)
@@ -222,7 +222,7 @@ Partial Public Class frmDownload
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Error, "Transmission Error, Try Again !")
         End If
         Label11.ForeColor = Color.WhiteSmoke
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
     ''' <summary>
     ''' Writes one line per setting with market type, category and value, each -1 when its bytes are
@@ -282,14 +282,14 @@ Partial Public Class frmDownload
         UMSRouteObj = New UMSRoute
         CurrReq = 1520
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label5.ForeColor = Color.Gold
         lblErrRect.BackColor = Color.Yellow
         lblErrRect.Refresh()
         SendArr = GetSendArr(1420)
         Me.Tag = New Button
         ReDim SocketRcvArr(-1)
-        Sent = MITAREN_MsgBridge.DispatchMsg(SendArr, 1420, 1520, Me, False, True)
+        Sent = NIML_MsgBridge.DispatchMsg(SendArr, 1420, 1520, Me, False, True)
         If Sent = SendArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning, "Get ErrRect Query Sent, Waiting for Reply !")
             ExitFlag = False
@@ -314,7 +314,7 @@ Partial Public Class frmDownload
             End While
             RepArr = SocketRcvArr
             RecvBool = CBool(IIf(RepArr.Length = 0, False, True))
-            MITAREN_MsgBridge.RemoveMsgNode(1520)
+            NIML_MsgBridge.RemoveMsgNode(1520)
             If RecvBool = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RepArr) = eFBStatus.eFBStatus_Success Then
                     If RecvBool = True Then saveErrRect(RepArr)
@@ -340,7 +340,7 @@ Partial Public Class frmDownload
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Error, "Transmission Error, Try Again !")
         End If
         Label5.ForeColor = Color.WhiteSmoke
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
     Private Sub saveErrRect(ByRef ReplyArr() As Byte)
         Dim Rows As Integer
@@ -389,7 +389,7 @@ Partial Public Class frmDownload
         UMSRouteObj = New UMSRoute
         CurrReq = 3506
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label3.ForeColor = Color.Gold
         lblTrades.BackColor = Color.Gold
         lblTrades.Refresh()
@@ -403,7 +403,7 @@ Partial Public Class frmDownload
 
         Me.Tag = New Button
         ReDim SocketRcvArr(-1)
-        Sent = MITAREN_MsgBridge.DispatchMsg(SendArr, 3006, 3506, Me, False, True)
+        Sent = NIML_MsgBridge.DispatchMsg(SendArr, 3006, 3506, Me, False, True)
         If Sent = SendArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning, "Get Trades Query Sent, Waiting for Reply !")
             ExitFlag = False
@@ -437,7 +437,7 @@ Partial Public Class frmDownload
             RepArr = SocketRcvArr
             RecvBool = CBool(IIf(RepArr.Length = 0, False, True))
 
-            MITAREN_MsgBridge.RemoveMsgNode(3506)
+            NIML_MsgBridge.RemoveMsgNode(3506)
             If RecvBool = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RepArr) = eFBStatus.eFBStatus_Success Then
                     If RecvBool = True Then saveTrades_New(RepArr)
@@ -469,7 +469,7 @@ Partial Public Class frmDownload
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Error, "Transmission Error, Try Again !")
         End If
         Label3.ForeColor = Color.WhiteSmoke
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
     ''' <summary>
     ''' Writes each trade to the trade file and adds its quantity and value to the matching series'
@@ -566,14 +566,14 @@ Partial Public Class frmDownload
         UMSRouteObj = New UMSRoute
         CurrReq = 1506
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label3.ForeColor = Color.Gold
         lblTrades.BackColor = Color.Yellow
         lblTrades.Refresh()
         SendArr = GetSendArr(1406)
         Me.Tag = New Button
         ReDim SocketRcvArr(-1)
-        Sent = MITAREN_MsgBridge.DispatchMsg(SendArr, 1406, 1506, Me, False, True)
+        Sent = NIML_MsgBridge.DispatchMsg(SendArr, 1406, 1506, Me, False, True)
         If Sent = SendArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning, "Get Trades Query Sent, Waiting for Reply !")
             ExitFlag = False
@@ -596,7 +596,7 @@ Partial Public Class frmDownload
             RepArr = SocketRcvArr
             RecvBool = CBool(IIf(RepArr.Length = 0, False, True))
 
-            MITAREN_MsgBridge.RemoveMsgNode(1506)
+            NIML_MsgBridge.RemoveMsgNode(1506)
             If RecvBool = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RepArr) = eFBStatus.eFBStatus_Success Then
                     If RecvBool = True Then saveTrades(RepArr)
@@ -629,7 +629,7 @@ Partial Public Class frmDownload
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Error, "Transmission Error, Try Again !")
         End If
         Label3.ForeColor = Color.WhiteSmoke
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 #End Region
 

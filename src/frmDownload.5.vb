@@ -65,7 +65,7 @@ Partial Public Class frmDownload
         ' 3010 gives 3510.
         CurrReq = 3510
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label6.ForeColor = Color.Gold
         lblRetSLOrd.BackColor = Color.Yellow
         lblRetSLOrd.Refresh()
@@ -74,7 +74,7 @@ Partial Public Class frmDownload
         ' Cleared before dispatch so bytes left from an earlier request are not read as this reply
         ' after the loop.
         SocketRcvArr = New Byte() {}
-        Ret = MITAREN_MsgBridge.DispatchMsg(InBytArr, 3010, 3510, Me, False, True)
+        Ret = NIML_MsgBridge.DispatchMsg(InBytArr, 3010, 3510, Me, False, True)
         ' DispatchMsg is taken to return the number of bytes sent. Anything short of the full
         ' request counts as a send failure, and no reply is awaited.
         If Ret <> InBytArr.Length Then              'Not successful in sending Message
@@ -116,7 +116,7 @@ Partial Public Class frmDownload
             ' from Me.Tag in the loop. An empty SocketRcvArr here is taken as no reply.
             RetByteArr = SocketRcvArr
             SwitchArray = IIf(RetByteArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(3510)
+            NIML_MsgBridge.RemoveMsgNode(3510)
             If SwitchArray = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RetByteArr) = eFBStatus.eFBStatus_Success Then          'Check the Header for Error/Warning
                     If SwitchArray = True Then
@@ -150,7 +150,7 @@ Partial Public Class frmDownload
         Label6.ForeColor = Color.WhiteSmoke
         ' Reached on the send-failure path and the reply path alike, since neither returns early,
         ' so the route does not stay registered after this step.
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     Private Sub saveRetSLOrd(ByRef ReplyArr() As Byte)
@@ -198,14 +198,14 @@ Partial Public Class frmDownload
         UMSRouteObj = New UMSRoute
         CurrReq = 1519
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label7.ForeColor = Color.Gold
         lblRetInstOrd.BackColor = Color.Yellow
         lblRetInstOrd.Refresh()
         InBytArr = GetSendArr(1419)
         Me.Tag = New System.Windows.Forms.Button                             'empty the tag property
         SocketRcvArr = New Byte() {}
-        Ret = MITAREN_MsgBridge.DispatchMsg(InBytArr, 1419, 1519, Me, False, True)
+        Ret = NIML_MsgBridge.DispatchMsg(InBytArr, 1419, 1519, Me, False, True)
         If Ret <> InBytArr.Length Then              'Not successful in sending Message
             lblRetInstOrd.BackColor = Color.Red
             lblRetInstOrd.Refresh()
@@ -232,7 +232,7 @@ Partial Public Class frmDownload
             End While
             RetByteArr = SocketRcvArr
             SwitchArray = IIf(RetByteArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(1519)
+            NIML_MsgBridge.RemoveMsgNode(1519)
             If SwitchArray = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RetByteArr) = eFBStatus.eFBStatus_Success Then          'Check the Header for Error/Warning
                     If SwitchArray = True Then
@@ -258,7 +258,7 @@ Partial Public Class frmDownload
             End If
         End If
         Label7.ForeColor = Color.WhiteSmoke
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     Private Sub saveRetInstOrd(ByRef ReplyArr() As Byte)
@@ -306,14 +306,14 @@ Partial Public Class frmDownload
         UMSRouteObj = New UMSRoute
         CurrReq = 3502
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label8.ForeColor = Color.Gold
         lblRetOrd.BackColor = Color.Yellow
         lblRetOrd.Refresh()
         InBytArr = GetSendArr_New(3002)
         Me.Tag = New System.Windows.Forms.Button                             'empty the tag property
         SocketRcvArr = New Byte() {}
-        Ret = MITAREN_MsgBridge.DispatchMsg(InBytArr, 3002, 3502, Me, False, True)
+        Ret = NIML_MsgBridge.DispatchMsg(InBytArr, 3002, 3502, Me, False, True)
         If Ret <> InBytArr.Length Then              'Not successful in sending Message
             lblRetOrd.BackColor = Color.Red
             lblRetOrd.Refresh()
@@ -349,7 +349,7 @@ Partial Public Class frmDownload
             End While
             RetByteArr = SocketRcvArr
             SwitchArray = IIf(RetByteArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(3502)
+            NIML_MsgBridge.RemoveMsgNode(3502)
             If SwitchArray = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RetByteArr) = eFBStatus.eFBStatus_Success Then          'Check the Header for Error/Warning
                     If SwitchArray = True Then
@@ -378,7 +378,7 @@ Partial Public Class frmDownload
             End If
         End If
         Label8.ForeColor = Color.WhiteSmoke
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     Private Sub saveRetOrd_New(ByRef ReplyArr() As Byte)
@@ -424,7 +424,7 @@ Partial Public Class frmDownload
         UMSRouteObj = New UMSRoute
         CurrReq = 3509
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         Label2.ForeColor = Color.Gold
         lblPendSLOrd.BackColor = Color.Yellow
         lblPendSLOrd.Refresh()
@@ -436,7 +436,7 @@ Partial Public Class frmDownload
         Array.Copy(TempByteArr, 0, InBytArr, 70, 4)
         Me.Tag = New System.Windows.Forms.Button                             'empty the tag property
         SocketRcvArr = New Byte() {}
-        Ret = MITAREN_MsgBridge.DispatchMsg(InBytArr, 3009, 3509, Me, False, True)
+        Ret = NIML_MsgBridge.DispatchMsg(InBytArr, 3009, 3509, Me, False, True)
         If Ret <> InBytArr.Length Then              'Not successful in sending Message
             lblPendSLOrd.BackColor = Color.Red
             lblPendSLOrd.Refresh()
@@ -464,7 +464,7 @@ Partial Public Class frmDownload
             End While
             RetByteArr = SocketRcvArr
             SwitchArray = IIf(RetByteArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(3509)
+            NIML_MsgBridge.RemoveMsgNode(3509)
             If SwitchArray = True Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, RetByteArr) = eFBStatus.eFBStatus_Success Then          'Check the Header for Error/Warning
                     If SwitchArray = True Then
@@ -493,7 +493,7 @@ Partial Public Class frmDownload
             End If
         End If
         Label2.ForeColor = Color.WhiteSmoke
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     Private Sub savePendSLOrd(ByRef ReplyArr() As Byte)

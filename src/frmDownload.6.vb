@@ -28,7 +28,7 @@ Partial Public Class frmDownload
         CurrReq = 1514
 
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
 
         Label1.ForeColor = Color.Gold
         lblPendInstOrd.BackColor = Color.Yellow
@@ -43,7 +43,7 @@ Partial Public Class frmDownload
 
         ' DispatchMsg returns the number of bytes sent. Only a full send, equal to SndArr.Length,
         ' counts as a sent query.
-        TotArrSize = MITAREN_MsgBridge.DispatchMsg(SndArr, 1414, 1514, Me, False, True)
+        TotArrSize = NIML_MsgBridge.DispatchMsg(SndArr, 1414, 1514, Me, False, True)
 
         If TotArrSize = SndArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning,
@@ -83,7 +83,7 @@ Partial Public Class frmDownload
             ' SocketRcvArr means no data.
             ReplyArr = SocketRcvArr
             ValidRR = IIf(ReplyArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(1514)
+            NIML_MsgBridge.RemoveMsgNode(1514)
 
             If ValidRR Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = eFBStatus.eFBStatus_Success Then
@@ -121,7 +121,7 @@ Partial Public Class frmDownload
 
         ' This pairs with the Add at the start of the method. It runs on both the sent path and
         ' the failed-send path.
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     ''' <summary>
@@ -197,7 +197,7 @@ Partial Public Class frmDownload
 
         UMSRouteObj = New UMSRoute
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
 
         lblHDFG.ForeColor = Color.Gold
         lblPendOrd.BackColor = Color.Gold
@@ -213,7 +213,7 @@ Partial Public Class frmDownload
 
         ReDim SocketRcvArr(-1)
 
-        TotArrSize = MITAREN_MsgBridge.DispatchMsg(SndArr, 3001, 3501, Me, False, True)
+        TotArrSize = NIML_MsgBridge.DispatchMsg(SndArr, 3001, 3501, Me, False, True)
         If TotArrSize = SndArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning,
                            "Pending Order Query Sent, Waiting for Reply !")
@@ -250,7 +250,7 @@ Partial Public Class frmDownload
 
             ReplyArr = SocketRcvArr
             ValidRR = IIf(ReplyArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(3501)
+            NIML_MsgBridge.RemoveMsgNode(3501)
 
             If ValidRR Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = eFBStatus.eFBStatus_Success Then
@@ -293,7 +293,7 @@ Partial Public Class frmDownload
 
         lblHDFG.ForeColor = Color.WhiteSmoke
 
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     ''' <summary>
@@ -359,7 +359,7 @@ Partial Public Class frmDownload
 
         UMSRouteObj = New UMSRoute
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
 
         lblHDFG.ForeColor = Color.Gold
         lblPendOrd.BackColor = Color.Gold
@@ -369,7 +369,7 @@ Partial Public Class frmDownload
         Me.Tag = New System.Windows.Forms.Button
         ReDim SocketRcvArr(-1)
 
-        TotArrSize = MITAREN_MsgBridge.DispatchMsg(SndArr, 1401, 1501, Me, False, True)
+        TotArrSize = NIML_MsgBridge.DispatchMsg(SndArr, 1401, 1501, Me, False, True)
 
         If TotArrSize = SndArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning,
@@ -400,7 +400,7 @@ Partial Public Class frmDownload
 
             ReplyArr = SocketRcvArr
             ValidRR = IIf(ReplyArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(1501)
+            NIML_MsgBridge.RemoveMsgNode(1501)
 
             If ValidRR Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = eFBStatus.eFBStatus_Success Then
@@ -436,7 +436,7 @@ Partial Public Class frmDownload
 
         lblHDFG.ForeColor = Color.WhiteSmoke
 
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     ''' <summary>
@@ -496,7 +496,7 @@ Partial Public Class frmDownload
 
         UMSRouteObj = New UMSRoute
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
 
         lblULListH.ForeColor = Color.Gold
         lblULList.BackColor = Color.Gold
@@ -506,7 +506,7 @@ Partial Public Class frmDownload
         Me.Tag = New System.Windows.Forms.Button
         ReDim SocketRcvArr(-1)
 
-        TotArrSize = MITAREN_MsgBridge.DispatchMsg(SndArr, 3097, 3597, Me, False, True)
+        TotArrSize = NIML_MsgBridge.DispatchMsg(SndArr, 3097, 3597, Me, False, True)
 
         If TotArrSize = SndArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning,
@@ -536,7 +536,7 @@ Partial Public Class frmDownload
 
             ReplyArr = SocketRcvArr
             ValidRR = IIf(ReplyArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(3597)
+            NIML_MsgBridge.RemoveMsgNode(3597)
 
             If ValidRR Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = eFBStatus.eFBStatus_Success Then
@@ -572,7 +572,7 @@ Partial Public Class frmDownload
 
         lblULListH.ForeColor = Color.WhiteSmoke
 
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     ''' <summary>
@@ -624,7 +624,7 @@ Partial Public Class frmDownload
 
         UMSRouteObj = New UMSRoute
         UMSRouteObj.RegisterUMSType(7505)
-        MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
 
         lblProdListH.ForeColor = Color.Gold
         lblProdList.BackColor = Color.Gold
@@ -634,7 +634,7 @@ Partial Public Class frmDownload
         Me.Tag = New System.Windows.Forms.Button
         ReDim SocketRcvArr(-1)
 
-        TotArrSize = MITAREN_MsgBridge.DispatchMsg(SndArr, 3098, 3598, Me, False, True)
+        TotArrSize = NIML_MsgBridge.DispatchMsg(SndArr, 3098, 3598, Me, False, True)
 
         If TotArrSize = SndArr.Length Then
             UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning,
@@ -664,7 +664,7 @@ Partial Public Class frmDownload
 
             ReplyArr = SocketRcvArr
             ValidRR = IIf(ReplyArr.Length = 0, False, True)
-            MITAREN_MsgBridge.RemoveMsgNode(3598)
+            NIML_MsgBridge.RemoveMsgNode(3598)
 
             If ValidRR Then
                 If UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = eFBStatus.eFBStatus_Success Then
@@ -700,7 +700,7 @@ Partial Public Class frmDownload
 
         lblProdListH.ForeColor = Color.WhiteSmoke
 
-        MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+        NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
     End Sub
 
     ''' <summary>

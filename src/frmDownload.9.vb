@@ -21,7 +21,7 @@ Partial Public Class frmDownload
     ' The route stays in the shared register only for this request; it is removed at the end on
     ' every path.
     UMSRouteObj.RegisterUMSType(7505)
-    Init.MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+    Init.NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
     lblDutyCategoryListH.ForeColor = Color.Gold
     lblDutyCategoryList.BackColor = Color.Gold
     lblDutyCategoryList.Refresh()
@@ -33,7 +33,7 @@ Partial Public Class frmDownload
     ' below.
     Init.SocketRcvArr = New Byte(-1) {}
     ' 3558 here must match CurrReq and the RemoveMsgNode call below.
-    SenderLen = Init.MITAREN_MsgBridge.DispatchMsg(SendArr, 3058, 3558, Me, False, True)
+    SenderLen = Init.NIML_MsgBridge.DispatchMsg(SendArr, 3058, 3558, Me, False, True)
     ' Only a complete write counts as sent. A short or failed write goes to the error branch,
     ' which does not call the save routine, so the stored tables keep their previous contents.
     If SenderLen = SendArr.Length Then
@@ -62,7 +62,7 @@ Partial Public Class frmDownload
       End While
       ReplyArr = Init.SocketRcvArr
       DataReceived = IIf(ReplyArr.Length = 0, False, True)
-      Init.MITAREN_MsgBridge.RemoveMsgNode(3558)
+      Init.NIML_MsgBridge.RemoveMsgNode(3558)
       If DataReceived Then
         If Utility.UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = Init.eFBStatus.eFBStatus_Success Then
           If DataReceived Then Call saveSupportingInformation(ReplyArr)
@@ -91,7 +91,7 @@ Partial Public Class frmDownload
       Call Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Error, "Transmission Error, Try Again !")
     End If
     lblDutyCategoryListH.ForeColor = Color.WhiteSmoke
-    Init.MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+    Init.NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
   End Sub
 
   Private Sub saveSupportingInformation(ByRef ReplyArr() As Byte)
@@ -158,7 +158,7 @@ Partial Public Class frmDownload
     CurrReq = 3559
     UMSRouteObj = New UMSRoute()
     UMSRouteObj.RegisterUMSType(7505)
-    Init.MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+    Init.NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
     ' This download drives the duty category labels too, so its colour replaces the one left by
     ' the supporting information download.
     lblDutyCategoryListH.ForeColor = Color.Gold
@@ -167,7 +167,7 @@ Partial Public Class frmDownload
     SendArr = Utility.GetSendArr_New(3059)
     Me.Tag = New Button
     Init.SocketRcvArr = New Byte(-1) {}
-    SenderLen = Init.MITAREN_MsgBridge.DispatchMsg(SendArr, 3059, 3559, Me, False, True)
+    SenderLen = Init.NIML_MsgBridge.DispatchMsg(SendArr, 3059, 3559, Me, False, True)
     If SenderLen = SendArr.Length Then
       Call Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Warning, "Client Category Details Query Sent, Waiting for Reply !")
       ExitFlag = False
@@ -190,7 +190,7 @@ Partial Public Class frmDownload
       End While
       ReplyArr = Init.SocketRcvArr
       DataReceived = IIf(ReplyArr.Length = 0, False, True)
-      Init.MITAREN_MsgBridge.RemoveMsgNode(3559)
+      Init.NIML_MsgBridge.RemoveMsgNode(3559)
       If DataReceived Then
         If Utility.UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = Init.eFBStatus.eFBStatus_Success Then
           If DataReceived Then Call saveClientCategoryDetails(ReplyArr)
@@ -216,7 +216,7 @@ Partial Public Class frmDownload
       Call Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Error, "Transmission Error, Try Again !")
     End If
     lblDutyCategoryListH.ForeColor = Color.WhiteSmoke
-    Init.MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+    Init.NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
   End Sub
 
   Private Sub saveClientCategoryDetails(ByRef ReplyArr() As Byte)
@@ -270,14 +270,14 @@ Partial Public Class frmDownload
     CurrReq = 3581
     UMSRouteObj = New UMSRoute()
     UMSRouteObj.RegisterUMSType(7505)
-    Init.MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+    Init.NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
     lblClientListH.ForeColor = Color.Gold
     lblClientList.BackColor = Color.Gold
     lblClientList.Refresh()
     SendArr = Utility.GetSendArr_New(3081)
     Me.Tag = New Button
     Init.SocketRcvArr = New Byte(-1) {}
-    SenderLen = Init.MITAREN_MsgBridge.DispatchMsg(SendArr, 3081, 3581, Me, False, True)
+    SenderLen = Init.NIML_MsgBridge.DispatchMsg(SendArr, 3081, 3581, Me, False, True)
     If SenderLen = SendArr.Length Then
       Call Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Warning, "Client List Query Sent, Waiting for Reply !")
       ExitFlag = False
@@ -300,7 +300,7 @@ Partial Public Class frmDownload
       End While
       ReplyArr = Init.SocketRcvArr
       DataReceived = IIf(ReplyArr.Length = 0, False, True)
-      Init.MITAREN_MsgBridge.RemoveMsgNode(3581)
+      Init.NIML_MsgBridge.RemoveMsgNode(3581)
       If DataReceived Then
         If Utility.UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = Init.eFBStatus.eFBStatus_Success Then
           If DataReceived Then Call saveClientList(ReplyArr)
@@ -326,7 +326,7 @@ Partial Public Class frmDownload
       Call Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Error, "Transmission Error, Try Again !")
     End If
     lblClientListH.ForeColor = Color.WhiteSmoke
-    Init.MITAREN_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
+    Init.NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
   End Sub
 
   Private Sub saveClientList(ByRef ReplyArr() As Byte)

@@ -493,7 +493,7 @@ Partial Public Class frmMarketwatch
                     End If
                 End If
             Next j
-            SetExportFlagTrue(sender, FormName, tmpTblExport, tmpTable)
+            SetExportFlagTrue(sender, FormName, tmpTblExport, tmpTableFiltered)
             frmExport.ShowDialog()
         End With
     End Sub

@@ -59,7 +59,7 @@ Partial Public Class frmMarketwatch
         BCastFetchTimer.Enabled = False
 
         ' This route is unregistered on every close, even when no menu item matched.
-        Init.MITAREN_MsgBridge.BCastRouteRegister.Remove(BCastRouteObj)
+        Init.NIML_MsgBridge.BCastRouteRegister.Remove(BCastRouteObj)
     End Sub
 
 

@@ -573,11 +573,11 @@ Partial Public Class frmMarketwatch
 
     Private Sub MainGrid_CellClick(sender As Object, e As CellClickEventArgs) Handles MainGrid.CellClick
         ' Any click resets ALOStartTime to the current time.
-        ALOStartTime = Now
+        Start.ALOStartTime = Now
     End Sub
 
     Private Sub MainGrid_CellDoubleClick(sender As Object, e As CellClickEventArgs) Handles MainGrid.CellDoubleClick
-        ALOStartTime = Now
+        Start.ALOStartTime = Now
         OpenBBO()
     End Sub
 

@@ -471,7 +471,7 @@ Partial Public Class frmMarketwatch
         PostBCastFetchArr.CQ_Append(UMSPart, UMSPart.GetLength(0))
         ' Only messages of type 1707 are counted in Var3.
         If UMSType = 1707 Then
-            Var3 = Var3 + 1
+            Start.Var3 = Start.Var3 + 1
         End If
 
     End Sub

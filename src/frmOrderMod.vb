@@ -190,6 +190,7 @@ Public Class frmOrderMod
     End Function
 
     Private Function GetSelSeriesId() As Integer
+        Return FindSeriesId(FillSeriesId)
     End Function
 
     Private Sub ModifyOrder(ByVal sender As System.Object)
@@ -238,66 +239,18 @@ Public Class frmOrderMod
         SetSnapQuote(FillSeriesId)
     End Sub
 
-    Private Sub FindHelp_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
-        FindStr = ""
-    End Sub
-
-    Private Sub FindHelp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        FindItemHelpString(sender, e)
-    End Sub
-
-    Private Sub FindItemHelpString(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        Dim cbo As ComboBox = sender
-        Dim lngCboItemNum As Integer
-
-        ' Typed letters, digits, punctuation and spaces build up a prefix search. A character that
-        ' matches no item is removed again, so the buffer always holds a prefix that matches.
-        If Char.IsLetterOrDigit(e.KeyChar) Or Char.IsPunctuation(e.KeyChar) Or Char.IsWhiteSpace(e.KeyChar) Then
-            FindStr &= e.KeyChar
-            lngCboItemNum = cbo.FindString(FindStr)
-            If lngCboItemNum <> -1 Then
-                cbo.SelectedIndex = lngCboItemNum
-            Else
-                If Len(FindStr) > 0 Then
-                    FindStr = Mid(FindStr, 1, Len(FindStr) - 1)
-                End If
-            End If
-            e.Handled = True
-        End If
-
-        ' Backspace (character code 8) shortens the prefix. When the prefix becomes empty, the
-        ' selection goes back to the first item.
-        If Asc(e.KeyChar) = 8 Then
-            If Len(FindStr) > 0 Then
-                FindStr = Mid(FindStr, 1, Len(FindStr) - 1)
-            End If
-            If FindStr.Length = 0 Then
-                cbo.SelectedIndex = 0
-                e.Handled = True
-            Else
-                lngCboItemNum = cbo.FindString(FindStr)
-                If lngCboItemNum <> 0 Then
-                    cbo.SelectedIndex = lngCboItemNum
-                End If
-                e.Handled = True
-            End If
-        End If
-        cbo.SelectionLength = FindStr.Length
-    End Sub
-
-    Private Sub FindCboHelp_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        Dim cbo As ComboBox = sender
-        If e.KeyCode = System.Windows.Forms.Keys.Down Or e.KeyCode = System.Windows.Forms.Keys.Up Then
-            ' Arrow keys clear the typed prefix so that the next typed character starts a new
-            ' search.
-            FindStr = ""
-            cbo.SelectedText = ""
-        End If
-    End Sub
-
     Private Sub ipClientCode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
         Handles ipOrdQty.KeyDown, ipOrdPrice.KeyDown, ipProtPrice.KeyDown, ipNoDays.KeyDown
+        IdxSeriesArr = GetSelSeriesId()
+        StepValue(sender, e, TickSize)
+        frmOrderMod_KeyDown(sender, e)
+    End Sub
 
+    ''' <summary>
+    ''' Up/Down step the quantity by one and the order price by one tick. Shared with frmOrder,
+    ''' whose input controls carry the same names.
+    ''' </summary>
+    Friend Shared Sub StepValue(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs, ByVal TickSize As Integer)
         Dim ValLng As Integer
         Dim PriceInitVal, QtyInitVal As String
         Dim Count, QuoteIdx As Integer
@@ -313,24 +266,23 @@ Public Class frmOrderMod
             Dim tmpSpdCtrl As FarPoint.Win.Input.FpInteger
             tmpSpdCtrl = sender
             Select Case tmpSpdCtrl.Name
-                Case ipOrdQty.Name
+                Case "ipOrdQty"
                     If e.KeyCode = Keys.Up Then
-                        ipOrdQty.Text = Convert.ToInt32(ipOrdQty.Text) + 1
+                        tmpSpdCtrl.Text = Convert.ToInt32(tmpSpdCtrl.Text) + 1
                     ElseIf e.KeyCode = Keys.Down Then
                         ' The quantity never goes below zero, which matches the control's MinValue
                         ' of 0.
-                        If Convert.ToInt32(ipOrdQty.Text) <> 0 Then
-                            ipOrdQty.Text = Convert.ToInt32(ipOrdQty.Text) - 1
+                        If Convert.ToInt32(tmpSpdCtrl.Text) <> 0 Then
+                            tmpSpdCtrl.Text = Convert.ToInt32(tmpSpdCtrl.Text) - 1
                         End If
                     End If
             End Select
-        ElseIf (sender.ToString.Trim = "FarPoint.Win.Input.FpCurrency") Then
-            Dim tmpSpdCtrl As FarPoint.Win.Input.FpCurrency
+        ElseIf (sender.ToString.Trim = "FarPoint.Win.Input.FpDouble") Then
+            Dim tmpSpdCtrl As FarPoint.Win.Input.FpDouble
             tmpSpdCtrl = sender
             Select Case tmpSpdCtrl.Name
-                Case ipOrdPrice.Name
-                    IdxSeriesArr = GetSelSeriesId()
-                    Price = ipOrdPrice.Value
+                Case "ipOrdPrice"
+                    Price = tmpSpdCtrl.Value
                     If TickSize <> 0 Then
                         If e.KeyCode = Keys.Up Then
                             ' Price is in currency units and TickSize in hundredths, so the price
@@ -343,7 +295,7 @@ Public Class frmOrderMod
                             Else
                                 Price = Price + (TickSize / 100)
                             End If
-                            ipOrdPrice.Value = Price
+                            tmpSpdCtrl.Value = Price
                         ElseIf e.KeyCode = Keys.Down Then
                             If Price <> 0 Then
                                 ' Down snaps an off-tick price to the tick below it, so 10.03
@@ -358,13 +310,12 @@ Public Class frmOrderMod
                             ' The control is written only when the result is not negative, so
                             ' stepping down never shows a price below zero.
                             If Price >= 0 Then
-                                ipOrdPrice.Value = Price
+                                tmpSpdCtrl.Value = Price
                             End If
                         End If
                     End If
             End Select
         End If
-        frmOrderMod_KeyDown(sender, e)
     End Sub
 
     Public Function SaveToFile(ByVal SenderArr() As Byte, ByRef ReplyArr() As Byte, ByVal ClientType As String, ByVal OrdType As String) As Boolean
@@ -460,9 +411,6 @@ Public Class frmOrderMod
         Return True
     End Function
 
-    Private Sub chkAlertSetting_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
-    End Sub
-
     Public Function UpdateMe() As Boolean
         Dim Qty As Integer = 0
         Dim Price As Decimal = 0.0
@@ -485,9 +433,6 @@ Public Class frmOrderMod
         Return True
     End Function
 
-    Private Sub chkSubmit2Batch_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-    End Sub
-
     Private Sub cmbRetention_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles cmbRetention.SelectedIndexChanged
         If cmbRetention.SelectedIndex <= 1 Then
@@ -497,17 +442,32 @@ Public Class frmOrderMod
         End If
     End Sub
 
-    Private Sub chkAlertSetting_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-    End Sub
-
     Private Sub btnInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInfo.Click
     End Sub
 
+    ''' <summary>
+    ''' This window has no quote panel: its series line is the contract, asset and product labels
+    ''' and the tick size the price keys step by.
+    ''' </summary>
     Public Function SetSnapQuote(ByVal tmpSeriesId As Integer) As Boolean
+        Dim Idx As Integer = FindSeriesId(tmpSeriesId)
+        If Idx < 0 Then Return False
+        lblContractCode.Text = MWArr(Idx).SeriesCode
+        lblAssetCode.Text = MWArr(Idx).AssetCode
+        lblProdType.Text = MWArr(Idx).ProdCode
+        TickSize = FindTickSize(tmpSeriesId)
         Return True
     End Function
 
     Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
+        FillFromMW(FormType, FillSeriesId, ipOrdQty, ipOrdPrice)
+    End Sub
+
+    ''' <summary>
+    ''' Copies the opposite best quantity and price of the series into the entry fields (shared
+    ''' with frmOrder).
+    ''' </summary>
+    Friend Shared Sub FillFromMW(ByVal FormType As Char, ByVal FillSeriesId As Integer, ByVal ipOrdQty As FarPoint.Win.Input.FpInteger, ByVal ipOrdPrice As FarPoint.Win.Input.FpDouble)
         Dim MWArrIdx As Integer
         MWArrIdx = GetMWArrIdx(FillSeriesId)
         ' A buy fills in from the opposite side, the best sell, and a sell fills in from the best

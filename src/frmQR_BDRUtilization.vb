@@ -94,7 +94,7 @@ Public Class frmQR_BDRUtilization
         ' after Load. Without it the reply notice would never end the wait loop.
         UMSRouteObj.RegisterUMSType(7505) 'Client Order Receive
 
-        Init.MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        Init.NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
 
         col_Txt = New DataColumn
         col_Txt.ColumnName = "SettlementType"
@@ -677,7 +677,7 @@ Public Class frmQR_BDRUtilization
         SocketRcvArr = New Byte() {}
         ' A return equal to SendingArr.Length means every byte was sent. Anything else is treated
         ' as a transmission error, and no wait loop is entered.
-        result = MITAREN_MsgBridge.DispatchMsg(SendingArr, PacketRequestId, PacketReplyId, Me, False, True)
+        result = NIML_MsgBridge.DispatchMsg(SendingArr, PacketRequestId, PacketReplyId, Me, False, True)
 
         ' Function will return no of bytes sent. 
 
@@ -721,7 +721,7 @@ Public Class frmQR_BDRUtilization
             ' MoreDataFlag is reused here to mean that some reply bytes were received.
             MoreDataFlag = IIf(ReplyArr.Length = 0, False, True)
             ' Removing Network Interface as Transmission has been over 
-            Init.MITAREN_MsgBridge.RemoveMsgNode(PacketReplyId)
+            Init.NIML_MsgBridge.RemoveMsgNode(PacketReplyId)
 
             ' Checking is there any data received or not 
             ' If data not received, FB control will display corresponding message 

@@ -86,7 +86,7 @@ Public Class frmQR_FundUtilization
         ' Registration happens before the Shown event sends the first request, so its reply can be
         ' routed here.
         UMSRouteObj.RegisterUMSType(7505)
-        Init.MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        Init.NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
         tmpCol = New DataColumn
         tmpCol.ColumnName = "SettlementType"
         tmpCol.DataType = System.Type.GetType("System.String")
@@ -615,7 +615,7 @@ Public Class frmQR_FundUtilization
 
         ' Emptied before dispatch so bytes from an earlier request cannot be parsed as this reply.
         Init.SocketRcvArr = New Byte(-1) {}
-        ReqSts = Init.MITAREN_MsgBridge.DispatchMsg(SendArr, PacketRequestId, PacketReplyId, Me, False, True)
+        ReqSts = Init.NIML_MsgBridge.DispatchMsg(SendArr, PacketRequestId, PacketReplyId, Me, False, True)
 
         ' The request counts as sent only if DispatchMsg reports the full packet length. Anything
         ' else is shown as a transmission error and the grid is left as it was.
@@ -651,7 +651,7 @@ Public Class frmQR_FundUtilization
             AccumReadArr = Init.SocketRcvArr
             AccumFlag = CBool(IIf(AccumReadArr.Length = 0, False, True))
             ' Called once the loop ends, whatever ended it.
-            Init.MITAREN_MsgBridge.RemoveMsgNode(PacketReplyId)
+            Init.NIML_MsgBridge.RemoveMsgNode(PacketReplyId)
 
             If AccumFlag = True Then
                 ' When the status read from the reply is not success, the grid is emptied rather

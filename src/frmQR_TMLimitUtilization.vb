@@ -98,7 +98,7 @@ Public Class frmQR_TMLimitUtilization
 
         ' Must equal the 7505 tested in UMSRouteObj_UMSArrived, or a reply never sets ExitFlag.
         UMSRouteObj.RegisterUMSType(7505)               ' Register UMS Type as 7505
-        Init.MITAREN_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
+        Init.NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
 
         ' Order and names here are relied on elsewhere: MainGrid_KeyPress indexes this table by
         ' grid column number, and FillGridData and CreateExportTable use these names. Lengths 15
@@ -661,7 +661,7 @@ Public Class frmQR_TMLimitUtilization
         ' empty array after the loop means no reply data came back.
         Init.SocketRcvArr = New Byte(-1) {}
 
-        ErrCode = Init.MITAREN_MsgBridge.DispatchMsg(SendArr, Me.PacketRequestId, Me.PacketReplyId, Me, False, True)
+        ErrCode = Init.NIML_MsgBridge.DispatchMsg(SendArr, Me.PacketRequestId, Me.PacketReplyId, Me, False, True)
 
         ' Success is judged only by the return value equalling the full request length. Any other
         ' value is shown as a transmission error and no reply is awaited.
@@ -700,7 +700,7 @@ Public Class frmQR_TMLimitUtilization
             tmpFlag = IIf(ReplyArr.Length = 0, False, True)
             ' The reply node is removed on every path that sent the request, whether or not data
             ' came back.
-            Init.MITAREN_MsgBridge.RemoveMsgNode(Me.PacketReplyId)
+            Init.NIML_MsgBridge.RemoveMsgNode(Me.PacketReplyId)
 
             If tmpFlag = True Then
 

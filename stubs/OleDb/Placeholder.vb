@@ -1,2 +1,0 @@
-Namespace OleDb
-End Namespace
