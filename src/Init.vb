@@ -315,7 +315,7 @@ Public Module Init
     Public SeriesArr() As tSeries
     Public SeriesDCArr() As tSeriesDC
     Public ProdArr() As tProduct
-    Public SpotPriceArr() As tSpotPrice
+    Public SpotPriceArr(-1) As tSpotPrice
     ''' <summary>No download fills it yet; it starts empty so the loops over it do nothing.</summary>
     Public SpreadSeriesArr(-1) As tSpreadSeries
     Public AssetViewArr() As tAssetView

@@ -302,7 +302,7 @@ Partial Public Class Start
 
     End Sub
 
-    Private Sub ImportantLinksToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ImportantLinksToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ImportantLinksToolStripMenuItem.Click
         ' This uses the default form instance, so repeated clicks reuse one window.
         frmImportantLinks.MdiParent = Me
         frmImportantLinks.BringToFront()
