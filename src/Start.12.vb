@@ -483,7 +483,7 @@ Partial Public Class Start
         End If
     End Sub
 
-    Private Sub OptExeToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub OptExeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OptExeToolStripMenuItem.Click
         frmOptionExercise.MdiParent = Me
         PictureBox1.SendToBack()
         frmOptionExercise.BringToFront()
@@ -493,7 +493,7 @@ Partial Public Class Start
         frmOptionExercise.WindowState = FormWindowState.Normal
     End Sub
 
-    Private Sub AssOptToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AssOptToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AssOptToolStripMenuItem.Click
         frmAssignedOptions.MdiParent = Me
         PictureBox1.SendToBack()
         frmAssignedOptions.BringToFront()

@@ -2,7 +2,7 @@ Option Explicit On
 Partial Public Class Start
     Inherits System.Windows.Forms.Form
 
-    Private Sub MarginViewToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub MarginViewToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MarginViewToolStripMenuItem.Click
 
         frmMarginView.MdiParent = Me
         ' The picture box is sent back so that it does not cover the child window.
@@ -89,7 +89,7 @@ Partial Public Class Start
 
     End Sub
 
-    Private Sub BroadcastTestingToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub BroadcastTestingToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BroadcastTestingToolStripMenuItem.Click
 
         frmBroadcastTest.MdiParent = Me
         PictureBox1.SendToBack()

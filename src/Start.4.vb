@@ -205,6 +205,9 @@ Partial Public Class Start
                         End If
 
                         Call OpenMyMsgBox("SELDAREX", LogMsg)
+                        ' The killed remainder leaves the pending book, as a traded part does (7504).
+                        Call DelPendOrdFromFile(OrderID, ReplyQty)
+                        Call ReReadPendOrdFile()
 
                     Case 7503
 
@@ -471,6 +474,7 @@ Partial Public Class Start
                         Call UpdatePendOrder_SMTP(Encoding.UTF8.GetString(ReplyArr, 40, 25).Trim, _
                                                   IIf(Utility.GetNumber(ReplyArr, 32, 4) > Utility.GetNumber(ReplyArr, 36, 4), 14, 13))
                         Call ReReadPendOrdFile()
+                        Call ReReadRetPendOrdFile()
                     Case 7541
                         MessageHead = "I"
                         LogMsg = "Your Order {" & Encoding.UTF8.GetString(ReplyArr, 36, 25).Trim & "} has been returned due to Blocked Qty Violation" + vbNewLine
@@ -479,6 +483,7 @@ Partial Public Class Start
                         ' UpdatePendOrder_SMTP with code 15.
                         Call UpdatePendOrder_SMTP(Encoding.UTF8.GetString(ReplyArr, 36, 25).Trim, 15)
                         Call ReReadPendOrdFile()
+                        Call ReReadRetPendOrdFile()
                     Case 7542
                         MessageHead = "I"
                         ' Client code 2 (suspension) passes 9; any other value (square-off) passes

@@ -40,6 +40,8 @@ Partial Module Utility
             For i = 0 To .ExpGrid.Sheets(0).Rows.Count - 1
                 .ExpGrid.Sheets(0).Cells(i, 0).Value = True
             Next
+            .ExpGrid.Sheets(0).Columns(0).Width = 40
+            .ExpGrid.Sheets(0).Columns(1).Width = 250
             .PassEntryName = FormName
             .NewExpGrid.Sheets(0).DataSource = ExpTable
             .tmpPassTbl = ExpTable

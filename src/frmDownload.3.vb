@@ -550,7 +550,7 @@ Partial Public Class frmDownload
 
         End If
     End Sub
-    Private Sub DL_Groups()
+    Friend Sub DL_Groups()
         'Purpose : Send Download Groups Query to Host 
 
         Dim ReplyArr(), tmpArr() As Byte

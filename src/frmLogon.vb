@@ -145,8 +145,9 @@ Public Class frmLogon
 
         Utility.BeginSession()
 
-        ' Hiding ends this dialog; the download runs in a new form each session, since its Shown
-        ' handler does the work.
+        ' The dialog ends (and leaves the main window usable) once this handler returns; the
+        ' download runs in a new form each session, since its Shown handler does the work.
+        Me.DialogResult = DialogResult.OK
         Me.Hide()
         Dim DLForm As New frmDownload
         DLForm.StartPosition = FormStartPosition.CenterScreen

@@ -73,6 +73,7 @@ Partial Class frmMarketWatchQuery
         Me.lblActiveWin.Location = New System.Drawing.Point(8, 350)
         Me.lblActiveWin.Name = "lblActiveWin"
         Me.lblActiveWin.Size = New System.Drawing.Size(480, 18)
+        Me.lblActiveWin.UseMnemonic = False
         '
         'btnAdd
         '

@@ -451,19 +451,21 @@ Partial Public Class frmOrder
     ''' <summary>
     ''' Appends an accepted order (add or modify request and its reply) to the pending book in the
     ''' columns the download writes: DL_PEND_ORD.dat, or DL_PEND_SL_ORD.dat for a stop-loss order.
+    ''' TradedQty is the part of a modified order already traded.
     ''' </summary>
-    Public Shared Sub SavePendOrd(ByVal SendArr() As Byte, ByVal ReplyArr() As Byte)
+    Public Shared Sub SavePendOrd(ByVal SendArr() As Byte, ByVal ReplyArr() As Byte, Optional ByVal TradedQty As Integer = 0)
         Dim Enc As System.Text.Encoding = System.Text.Encoding.ASCII
         Dim Qty As String = GetNumber(SendArr, 74, 4).ToString
+        Dim PendQty As String = (GetNumber(SendArr, 74, 4) - TradedQty).ToString
         Dim Days As String = BitConverter.ToInt16(SendArr, 105).ToString
         Dim OrdId As String = Enc.GetString(ReplyArr, 234, 25).Trim
         Dim Client As String = Enc.GetString(SendArr, 90, 12).Trim
         Dim Retention As String = Enc.GetString(SendArr, 102, 3).Trim
         If GetNumber(SendArr, 0, 4) < 2030 Then
-            My.Computer.FileSystem.WriteAllText(PathStr & "\" & PendOrdFileName, String.Join("|", GetNumber(SendArr, 70, 4), Qty, Qty, GetNumber(SendArr, 78, 4), Days, Chr(SendArr(107)), _
+            My.Computer.FileSystem.WriteAllText(PathStr & "\" & PendOrdFileName, String.Join("|", GetNumber(SendArr, 70, 4), Qty, PendQty, GetNumber(SendArr, 78, 4), Days, Chr(SendArr(107)), _
                 Chr(SendArr(117)), OrdId, Retention, Client, Chr(SendArr(108)), 0, "N", Format(Now, "HH:mm:ss")) & vbCrLf, True)
         Else
-            My.Computer.FileSystem.WriteAllText(PathStr & "\" & PendStockLSFileName, String.Join("|", GetNumber(SendArr, 70, 4), Qty, Qty, GetNumber(SendArr, 78, 4), GetNumber(SendArr, 82, 4), _
+            My.Computer.FileSystem.WriteAllText(PathStr & "\" & PendStockLSFileName, String.Join("|", GetNumber(SendArr, 70, 4), Qty, PendQty, GetNumber(SendArr, 78, 4), GetNumber(SendArr, 82, 4), _
                 Retention, Days, "N", Chr(SendArr(107)), Chr(SendArr(108)), 0, OrdId, Client, Format(Now, "HH:mm:ss")) & vbCrLf, True)
         End If
         My.Forms.Start.ReReadPendOrdFile()

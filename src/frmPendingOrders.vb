@@ -79,7 +79,7 @@ Public Class frmPendingOrders
             .RefreshSeriesLine()
             .lblClientCode.Text = ModiRow("Client")
             .lblTranType.Text = IIf(ModiRow("SL") = "Y", "SL", IIf(ModiRow("OrderType") = "P", "Market", "Limit"))
-            .ipOrdQty.Text = .FillQty
+            .ipOrdQty.Text = .OrgQty
             .ipOrdPrice.Value = .FillPrice
             .ipProtPrice.Value = ModiRow("TrigPrice")
             .ipProtPrice.Enabled = (ModiRow("SL") = "Y")
@@ -91,8 +91,9 @@ Public Class frmPendingOrders
     End Sub
 
     ''' <summary>
-    ''' Sends the modification typed in frmOrderMod (2002, or 2031 for a stop-loss order). Once the
-    ''' exchange accepts it, the pending line is replaced by the modified order.
+    ''' Sends the modification typed in frmOrderMod (2002, or 2031 for a stop-loss order); the
+    ''' quantity is the order's total, traded part included. Once the exchange accepts it, the
+    ''' pending line is replaced by the modified order.
     ''' </summary>
     Public Sub SubmitModiOrders()
         Dim SendArr(), ReplyArr() As Byte
@@ -108,7 +109,7 @@ Public Class frmPendingOrders
             .btnLimit.Enabled = True
             If ReplyArr IsNot Nothing Then
                 My.Forms.Start.DelPendOrdFromFile(.OrderId, .FillQty)
-                frmOrder.SavePendOrd(SendArr, ReplyArr)
+                frmOrder.SavePendOrd(SendArr, ReplyArr, .OrgQty - .FillQty)
                 .Close()
             End If
         End With

@@ -59,6 +59,15 @@ Public Class frmWMConfig
         If TouchActSr Then ChkTouchLine.Checked = True
         If isNewMW Then Me.Text = "Create Market Watch"
         If SaveAS Then Me.Text = "Save Market Watch As"
+        ' The tick columns are narrow and the names wide.
+        SeriesGrid.Sheets(0).Columns(0).Width = 40
+        SeriesGrid.Sheets(0).Columns(5).Width = 200
+        ExpGrid.Sheets(0).Columns(0).Width = 40
+        ExpGrid.Sheets(0).Columns(1).Width = 250
+        ExpGrid.Sheets(0).Columns(2).Width = 150
+        ColorGrid.Sheets(0).Columns(0).Width = 100
+        ColorGrid.Sheets(0).Columns(1).Width = 100
+        ColorGrid.Sheets(0).Columns(2).Width = 130
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
@@ -88,12 +97,14 @@ Public Class frmWMConfig
         MakeLineStr()
 
         ' The window is opened again from the saved record, so it shows the new settings. A Save As
-        ' window was never shown and the source window stays as it is.
-        If Not SaveAS AndAlso tmpfrmMW.Visible Then
-            tmpfrmMW.Close()
-        End If
+        ' window was never shown and the source window stays as it is. Both happen once this
+        ' dialog has gone, since a window behind a modal dialog does not close.
+        Dim OldMW As frmMarketwatch = IIf(Not SaveAS AndAlso tmpfrmMW.Visible, tmpfrmMW, Nothing)
         Me.Close()
-        frmMarketwatch.OpenSavedMW(MWName)
+        Start.BeginInvoke(New MethodInvoker(Sub()
+                                                If OldMW IsNot Nothing Then OldMW.Close()
+                                                frmMarketwatch.OpenSavedMW(MWName)
+                                            End Sub))
     End Sub
 
     ''' <summary>

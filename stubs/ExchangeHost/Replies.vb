@@ -64,7 +64,8 @@ Module Replies
                     Sub(b, p, x)
                         PutInt(b, p, x.t.SeriesId) : PutText(b, p + 4, 25, x.t.No) : PutInt(b, p + 29, x.t.Qty) : PutInt(b, p + 33, x.t.Price)
                         PutInt(b, p + 37, 0) : PutText(b, p + 41, 25, x.Own.Id) : PutTime(b, p + 66, x.t.Time, 8) : PutTime(b, p + 74, x.t.Time, 8)
-                        PutText(b, p + 82, 25, x.Other.Member) : b(p + 107) = Asc(If(x.Other.Member = x.Own.Member, "O", "N")) : PutShort(b, p + 108, 0)
+                        Dim own = x.Other.Member = x.Own.Member
+                        PutText(b, p + 82, 25, If(own, "OWN", x.Other.Member)) : b(p + 107) = Asc(If(own, "O", "N")) : PutShort(b, p + 108, 0)
                         b(p + 110) = AscW(x.Own.Side) : b(p + 111) = AscW(x.Own.ClientType)
                     End Sub)
             Case 3096
@@ -94,6 +95,28 @@ Module Replies
                     Sub(b, p, e)
                         PutText(b, p, 25, S(e, "Code")) : PutText(b, p + 25, 150, S(e, "Name"))
                         PutInt(b, p + 175, I(e, "UCCType")) : PutInt(b, p + 179, I(e, "Type"))
+                    End Sub)
+            Case 3054, 3061, 3071
+                ' Member's trades 3554, group trades 3561 (the member's traders: no groups are kept), clientwise
+                ' position 3571: each side of a trade that is the member's, 4 rows of 106 bytes.
+                Dim list = Trades.SelectMany(Function(t) {New With {t, .Own = t.Buy}, New With {t, .Own = t.Sell}}).Where(Function(x) x.Own.Member = c.Member)
+                Return Pack(rep, list, 4, 106,
+                    Sub(b, p, x)
+                        PutInt(b, p, x.t.SeriesId) : PutText(b, p + 4, 25, x.t.No) : PutInt(b, p + 29, x.t.Qty) : PutInt(b, p + 33, x.t.Price)
+                        PutText(b, p + 37, 25, x.Own.Id) : PutText(b, p + 62, 10, x.Own.Trader) : PutText(b, p + 72, 25, x.Own.Client)
+                        b(p + 97) = AscW(x.Own.Side) : PutTime(b, p + 98, x.t.Time, 8)
+                    End Sub)
+            Case 3020
+                ' Pending session timing 3520: today's sessions not yet over, 20 rows of 20 bytes.
+                Return Pack(rep, Data.Elements("SessionTime").Where(Function(e) Today.Add(TimeSpan.Parse(S(e, "End"))) > Now), 20, 20,
+                    Sub(b, p, e)
+                        PutInt(b, p, I(e, "Id")) : PutTime(b, p + 4, Today.Add(TimeSpan.Parse(S(e, "Start"))), 8) : PutTime(b, p + 12, Today.Add(TimeSpan.Parse(S(e, "End"))), 8)
+                    End Sub)
+            Case 3086
+                ' Exchange calendar 3586: 7 rows of 59 bytes (date, day type T/H/W, description).
+                Return Pack(rep, Data.Elements("Calendar"), 7, 59,
+                    Sub(b, p, e)
+                        PutTime(b, p, Date.ParseExact(S(e, "Date"), "dd-MM-yyyy", Nothing), 8) : b(p + 8) = Asc(S(e, "Type")) : PutText(b, p + 9, 50, S(e, "Text"))
                     End Sub)
             Case 3087
                 Return Pack(rep, Data.Elements("Member").Where(Function(m) S(m, "Code") = c.Member).Elements("Trader"), 9, 50,
