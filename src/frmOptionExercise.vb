@@ -12,6 +12,11 @@ Public Class frmOptionExercise
         PacketReplyId = 3588
     End Sub
 
+    Private Sub frmOptionExercise_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        btnExercise.ForeColor = clsCustColor.ActionButton_ForeColor
+        btnExercise.BackColor = clsCustColor.ActionButton_BackColor
+    End Sub
+
     Private Sub btnExercise_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExercise.Click
         Dim Row As DataRowView
         Dim SendArr() As Byte

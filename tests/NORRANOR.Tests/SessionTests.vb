@@ -1,0 +1,40 @@
+' Log on, download and log off, through the program's own windows against the exchange stand-in.
+<Collection("Program")>
+Public Class SessionTests
+
+    <Fact>
+    Public Sub StartOpensTheLocalDatabaseAndTheSavedWatches()
+        Dim Main As Start = ProgramFixture.MainForm
+        Assert.Equal(ConnectionState.Open, Init.Cn.State)
+        Assert.True(IO.File.Exists(IO.Path.Combine(ProgramDir, "Data.SELDAREX")))
+        Assert.Contains(Main.ToolStripDropDownButton1.DropDownItems.Cast(Of ToolStripItem), Function(I) I.Text = "IIBX Default")
+        Assert.False(Main.LogOffToolStripMenuItem.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordLeavesTheProgramLoggedOff()
+        Assert.False(ProgramFixture.LogOn("T0001", "wrong"))
+        Assert.NotEqual(Init.eLogOnStatus.LOGGED_ON, Init.LogOnStatus)
+        Assert.False(ProgramFixture.MainForm.LogOffToolStripMenuItem.Enabled)
+        Global.NORRANOR.My.MyProject.Forms.frmLogon.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LogOnDownloadsTheSessionAndLogOffTearsItDown()
+        Assert.True(ProgramFixture.LogOn("T0001", "pass1"))
+        Assert.Equal("T0001", Init.TraderCd)
+        Assert.True(Init.SeriesArr.Length > 1)
+        Assert.True(Init.ProdArr.Length > 1)
+        Assert.Equal(Init.SeriesArr(1).SeriesId, Init.MWArr(Utility.FindSeriesId(Init.SeriesArr(1).SeriesId)).SeriesId)
+        Assert.True(ProgramFixture.MainForm.LogOffToolStripMenuItem.Enabled)
+
+        Dim LogOff As frmLogOff = Global.NORRANOR.My.MyProject.Forms.frmLogOff
+        LogOff.Show()
+        LogOff.btnYes.PerformClick()
+        ProgramFixture.Pump(5000, Function() Init.LogOnStatus <> Init.eLogOnStatus.LOGGED_ON)
+        Assert.NotEqual(Init.eLogOnStatus.LOGGED_ON, Init.LogOnStatus)
+        Assert.False(Init.DownloadFlag)
+        Assert.False(ProgramFixture.MainForm.LogOffToolStripMenuItem.Enabled)
+    End Sub
+
+End Class
