@@ -1114,6 +1114,7 @@ Partial Public Class Start
         ConnStatus = eConnStatus.NO_STATUS
         UpdtConnStatus()
         tsslSession.Text = "N/A"
+        tmrServerTime.Enabled = False
         tsslTime.Text = "00:00"
 
         DefaultSToolStripMenuItem.Enabled = True

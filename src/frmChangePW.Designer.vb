@@ -94,7 +94,7 @@ Partial Class frmChangePW
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(88, 22)
         Me.btnOK.TabIndex = 6
-        Me.btnOK.Text = "&OK"
+        Me.btnOK.Text = "OK"
         Me.btnOK.UseVisualStyleBackColor = True
         '
         'btnCancel

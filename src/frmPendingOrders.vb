@@ -7,7 +7,7 @@ Public Class frmPendingOrders
     Public Serieswise As Boolean = True
     Public Clientwise As Boolean
     Private tmpTable As New DataTable
-    Private ModiRow As DataRowView
+    Private ModiRow As DataRow
 
     Private Sub frmPendingOrders_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Utility.setFormPosition(Me)
@@ -57,9 +57,12 @@ Public Class frmPendingOrders
         MainGrid.Sheets(0).DataSource = tmpTable.DefaultView
     End Sub
 
-    Private Function SelRow() As DataRowView
+    ''' <summary>
+    ''' A copy of the selected order, which stays valid when the book is re-read meanwhile.
+    ''' </summary>
+    Private Function SelRow() As DataRow
         If MainGrid.ActiveSheet.ActiveRowIndex < 0 Or MainGrid.ActiveSheet.ActiveRowIndex >= tmpTable.DefaultView.Count Then Return Nothing
-        Return tmpTable.DefaultView(MainGrid.ActiveSheet.ActiveRowIndex)
+        Return tmpTable.DefaultView.ToTable.Rows(MainGrid.ActiveSheet.ActiveRowIndex)
     End Function
 
     Private Sub btnChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChange.Click
@@ -124,7 +127,7 @@ Public Class frmPendingOrders
     ''' Cancels one pending order at the exchange (2003, or 2032 for stop-loss) and drops it from the
     ''' pending file once the exchange confirms.
     ''' </summary>
-    Private Sub CancelOrder(ByVal Row As DataRowView)
+    Private Sub CancelOrder(ByVal Row As DataRow)
         Dim MsgId As Integer = IIf(Row("SL") = "Y", 2032, 2003)
         Dim SendArr() As Byte = frmOrder.GetOrdSendArr(MsgId, Row("SeriesId"), Row("PendQty"), Row("Price"), Row("TrigPrice"), Row("Client"), Row("Retention"), Row("Days"), Row("BuySell"), Row("ClientType"), Row("OrderType"), Row("OrderId"))
         If frmOrder.SendOrder(SendArr, MsgId, Me, lblReplyImage, lblReplyText) IsNot Nothing Then
@@ -139,7 +142,7 @@ Public Class frmPendingOrders
     End Sub
 
     Private Sub btnRemoveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveAll.Click
-        For Each Row As DataRowView In tmpTable.DefaultView.Cast(Of DataRowView).ToList
+        For Each Row As DataRow In tmpTable.DefaultView.ToTable.Rows
             CancelOrder(Row)
         Next
         RefreshBook()

@@ -66,11 +66,13 @@ Public Class frmReturnedOrders
     Private Sub btnResubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnResubmit.Click
         Dim SendArr(), ReplyArr() As Byte
         Dim MsgId, i As Integer
-        Dim Row As DataRowView
+        Dim Row As DataRow
         Dim Sel As FarPoint.Win.Spread.Model.ISheetSelectionModel = MainGrid.ActiveSheet.Models.Selection
+        Dim SelTable As DataTable = tmpTable.DefaultView.ToTable
         Dim Sent As New List(Of String)
-        For i = Math.Max(0, Math.Min(Sel.AnchorRow, Sel.LeadRow)) To Math.Min(tmpTable.DefaultView.Count - 1, Math.Max(Sel.AnchorRow, Sel.LeadRow))
-            Row = tmpTable.DefaultView(i)
+        ' A copy of the rows: the book may be re-read while the orders are sent.
+        For i = Math.Max(0, Math.Min(Sel.AnchorRow, Sel.LeadRow)) To Math.Min(SelTable.Rows.Count - 1, Math.Max(Sel.AnchorRow, Sel.LeadRow))
+            Row = SelTable.Rows(i)
             MsgId = IIf(Row("SL") = "Y", 2030, 2001)
             SendArr = frmOrder.GetOrdSendArr(MsgId, Row("SeriesId"), Row("RetQty"), Row("Price"), Row("TrigPrice"), Row("Client"), Row("Retention"), Row("Days"), Row("BuySell"), Row("ClientType"), Row("OrderType"), "")
             ReplyArr = frmOrder.SendOrder(SendArr, MsgId, Me, lblReplyImage, lblReplyText)
