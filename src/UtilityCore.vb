@@ -119,12 +119,40 @@ Partial Module Utility
     End Function
 
     ''' <summary>
-    ''' Fetches the new version's files before AppUpdater.exe is started. The vendor's update server
-    ''' and its log-in are not part of this program, so nothing can be fetched and False is returned
-    ''' (the caller then asks the user to check the VPN connection).
+    ''' Fetches the new version's files before AppUpdater.exe is started: every file in the home
+    ''' folder of the update host's SFTP log-in goes into the Update folder beside the program. The
+    ''' host ("name" or "name:port"), user and password are the DefSet.xml tags UPDHOST, UPDUSER and
+    ''' UPDPWD (value for the current server type). False when they are missing, or the host cannot
+    ''' be reached or refuses the log-in (the caller then asks the user to check the VPN connection).
     ''' </summary>
     Public Function DownloadUpdateFilesSFTP() As Boolean
-        Return False
+        Dim DefDet As New DefaultSettings
+        Dim UpdVal = Function(Tag As String) As String
+                         Dim Itm As Def_Setting = DefDet.GetElementByName(Tag)
+                         If Itm Is Nothing Then Return ""
+                         Return IIf(ServerType = eCurrEvnt.PRODUCTION_SERVER, Itm.DefVal_ProdServer, Itm.DefVal_TestServer)
+                     End Function
+        Dim HostPort() As String = UpdVal("UPDHOST").Split(":"c)
+        Dim Sftp As Renci.SshNet.SftpClient
+
+        Try
+            Sftp = New Renci.SshNet.SftpClient(HostPort(0), IIf(HostPort.Length > 1, CInt(Val(HostPort(HostPort.Length - 1))), 22), UpdVal("UPDUSER"), UpdVal("UPDPWD"))
+            Sftp.Connect()
+        Catch ex As Exception
+            Return False
+        End Try
+        Using Sftp
+            System.IO.Directory.CreateDirectory(PathStr & "\Update")
+            For Each RemoteFile As Renci.SshNet.Sftp.SftpFile In Sftp.ListDirectory(".")
+                If RemoteFile.IsRegularFile Then
+                    Using LocalFile As System.IO.FileStream = System.IO.File.Create(PathStr & "\Update\" & RemoteFile.Name)
+                        Sftp.DownloadFile(RemoteFile.FullName, LocalFile)
+                    End Using
+                End If
+            Next
+            Sftp.Disconnect()
+        End Using
+        Return True
     End Function
 
     ''' <summary>

@@ -3,8 +3,9 @@ Partial Module Utility
     ''' Loads DefSet.xml into the server and identity settings. The Environment attribute gives
     ''' ServerType; each tag holds a production and a test value: HOST1 the central trading server's
     ''' address, URL1 its name (looked up at log-on), PORT1 the port allocator's port, TMID and TRID
-    ''' the default trading-member and trader ids, WEBURL the Important Links host (for the current
-    ''' environment). Tags the file lacks keep their built-in values.
+    ''' the default trading-member and trader ids, WEBURL the Important Links host and ALO the idle
+    ''' minutes before the workstation locks, 0 = never (both for the current environment). Tags the
+    ''' file lacks keep their built-in values.
     ''' </summary>
     Public Sub ReadDefTagSetXMLFile()
         Dim DefDet As New DefaultSettings
@@ -31,6 +32,9 @@ Partial Module Utility
                     TDef_Trade_Id = TempItem.DefVal_TestServer
                 Case "WEBURL"
                     gURL = IIf(ServerType = eCurrEvnt.PRODUCTION_SERVER, TempItem.DefVal_ProdServer, TempItem.DefVal_TestServer)
+                Case "ALO"
+                    Start.ALOTimer = Val(IIf(ServerType = eCurrEvnt.PRODUCTION_SERVER, TempItem.DefVal_ProdServer, TempItem.DefVal_TestServer))
+                    Start.ALOFlag_XML = (Start.ALOTimer > 0)
             End Select
         Next
     End Sub

@@ -125,7 +125,7 @@ Partial Class frmAlert
         Me.colProduct.HeaderText = "Product"
         Me.colProduct.Name = "colProduct"
         Me.colProduct.ReadOnly = True
-        Me.colProduct.Width = 110
+        Me.colProduct.Width = 90
         '
         'colAudible
         '
@@ -143,7 +143,7 @@ Partial Class frmAlert
         '
         Me.colLTPL.HeaderText = "Price"
         Me.colLTPL.Name = "colLTPL"
-        Me.colLTPL.Width = 70
+        Me.colLTPL.Width = 62
         '
         'colChkLTPM
         '
@@ -155,43 +155,43 @@ Partial Class frmAlert
         '
         Me.colLTPM.HeaderText = "Price"
         Me.colLTPM.Name = "colLTPM"
-        Me.colLTPM.Width = 70
+        Me.colLTPM.Width = 62
         '
         'colChkQtyM
         '
         Me.colChkQtyM.HeaderText = "Volume >"
         Me.colChkQtyM.Name = "colChkQtyM"
-        Me.colChkQtyM.Width = 55
+        Me.colChkQtyM.Width = 62
         '
         'colQtyM
         '
         Me.colQtyM.HeaderText = "Quantity"
         Me.colQtyM.Name = "colQtyM"
-        Me.colQtyM.Width = 70
+        Me.colQtyM.Width = 62
         '
         'colChkValM
         '
         Me.colChkValM.HeaderText = "Turnover >"
         Me.colChkValM.Name = "colChkValM"
-        Me.colChkValM.Width = 60
+        Me.colChkValM.Width = 70
         '
         'colValM
         '
         Me.colValM.HeaderText = "Value"
         Me.colValM.Name = "colValM"
-        Me.colValM.Width = 80
+        Me.colValM.Width = 75
         '
         'colChkPriceM
         '
         Me.colChkPriceM.HeaderText = "Avg. Price >"
         Me.colChkPriceM.Name = "colChkPriceM"
-        Me.colChkPriceM.Width = 65
+        Me.colChkPriceM.Width = 75
         '
         'colPriceM
         '
         Me.colPriceM.HeaderText = "Price"
         Me.colPriceM.Name = "colPriceM"
-        Me.colPriceM.Width = 70
+        Me.colPriceM.Width = 62
         '
         'btnSave
         '

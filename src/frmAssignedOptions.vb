@@ -1,14 +1,14 @@
 ''' <summary>
-''' Assigned Options: the option contracts assigned to the trader's clients, asked with 3089; the
-''' reply 3589 holds 10 rows of 42 bytes from 232 of each packet (count at 230): +0 Int32
+''' Assigned Options: the option contracts assigned to the trader's clients, asked with 4002; the
+''' reply 4502 holds 10 rows of 42 bytes from 232 of each packet (count at 230): +0 Int32
 ''' SeriesId, +4 client code (25), +29 Int32 quantity, +33 'C' call / 'P' put, +34 packed
 ''' date-time (8). Options Exercise reads the same rows.
 ''' </summary>
 Public Class frmAssignedOptions
 
     Protected Overrides Sub DefineColumns()
-        PacketRequestId = 3089
-        PacketReplyId = 3589
+        PacketRequestId = 4002
+        PacketReplyId = 4502
         AddColumn("SeriesCode", "Contract Symbol", GetType(String), 110)
         AddColumn("ClientCd", "Client Code", GetType(String), 100)
         AddColumn("CallPut", "Call/Put", GetType(String), 60)

@@ -17,6 +17,11 @@ Public Class frmGroupLimit
         Dim DLForm As New frmDownload
         DLForm.DL_Groups()
         DLForm.Dispose()
+        FillFromGroupFile()
+    End Sub
+
+    ''' <summary>The rows of the group file as it stands.</summary>
+    Friend Sub FillFromGroupFile()
         tmpTable.Rows.Clear()
         For Each Fld As String() In ReadBook(Init.GroupFileName)
             If Fld.Length > 4 Then tmpTable.Rows.Add(Val(Fld(0)), Fld(4).Trim, Val(Fld(1)), Val(Fld(2)), Fld(3).Trim)

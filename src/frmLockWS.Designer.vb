@@ -113,8 +113,8 @@ Partial Class frmLockWS
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "frmLockWS"
         Me.ShowInTaskbar = False
+        Me.TopMost = True
         Me.Text = "Lock Workstation"
-        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         Me.pnlUnlock.ResumeLayout(False)
         Me.pnlUnlock.PerformLayout()
         Me.ResumeLayout(False)

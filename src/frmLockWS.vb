@@ -8,6 +8,7 @@ Public Class frmLockWS
 
     Private Sub frmLockWS_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         If Not Me.Visible Then Exit Sub
+        Me.Bounds = Screen.PrimaryScreen.Bounds
         UnlockFlag = False
         lblTrader.Text = "Locked by " & MemberCd & " / " & TraderCd
         txtPassword.Text = ""

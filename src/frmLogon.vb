@@ -133,7 +133,7 @@ Public Class frmLogon
         Start.tmrServerTime.Enabled = True
         MsgOftheDay = System.Text.Encoding.UTF8.GetString(ReplyArr, 247, 150).Trim
         CustodianFlag = (Chr(ReplyArr(401)) = "Y")
-        Start.tslEnv.Text = IIf(ServerType = eCurrEvnt.PRODUCTION_SERVER, "Production", "Test")
+        Start.tslEnv.Text = IIf(ServerType = eCurrEvnt.PRODUCTION_SERVER, "Prod", "Test")
         Start.ALOStartTime = Now
         Start.ALOFlag = True
 
@@ -141,6 +141,7 @@ Public Class frmLogon
             Dim UpdMsgBox As New MyMsgBox_98
             UpdMsgBox.StartPosition = FormStartPosition.CenterScreen
             UpdMsgBox.ShowDialog()
+            UpdMsgBox.Dispose()
         End If
 
         Utility.BeginSession()
@@ -152,5 +153,6 @@ Public Class frmLogon
         Dim DLForm As New frmDownload
         DLForm.StartPosition = FormStartPosition.CenterScreen
         DLForm.ShowDialog()
+        DLForm.Dispose()
     End Sub
 End Class

@@ -50,7 +50,7 @@ Partial Class frmShortcuts
         'colAction
         '
         Me.colAction.Text = "Action"
-        Me.colAction.Width = 270
+        Me.colAction.Width = 285
         '
         'btnClose
         '

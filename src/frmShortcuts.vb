@@ -13,7 +13,7 @@ Public Class frmShortcuts
             New String() {"F2 / -", "Market Watch: Sell Order for the Contract"}, _
             New String() {"F5", "Market Watch: Market Depth (Best 5)"}, _
             New String() {"Ctrl+F", "Market Watch / Reports: Find"}, _
-            New String() {"Enter", "Order Entry: Submit (once or twice, by the Order Submit Key)"}, _
+            New String() {"Enter", "Order Entry: Submit (as the Order Submit Key sets)"}, _
             New String() {"Alt+L", "Order Entry: Submit"}, _
             New String() {"Esc", "Order Entry / Reports: Close"}}
             lvKeys.Items.Add(New ListViewItem(KeyAction))

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Trader Group: the member's branches and traders (TM Limits, 3087) with the group each trader
-''' belongs to in the group file (GroupFileName, see frmGroupLimit; 0 = none).
+''' belongs to in the group file (GroupFileName, see frmGroupLimit; empty = none).
 ''' </summary>
 Public Class frmTraderGroupNew
 

@@ -62,6 +62,19 @@ Public Class ProgramFixture
         Return Init.LogOnStatus = Init.eLogOnStatus.LOGGED_ON AndAlso Init.DownloadFlag
     End Function
 
+    Public Shared Sub EnsureLoggedOff()
+        If Init.LogOnStatus <> Init.eLogOnStatus.LOGGED_ON Then Exit Sub
+        Dim LogOff As frmLogOff = Global.NORRANOR.My.MyProject.Forms.frmLogOff
+        LogOff.Show()
+        LogOff.btnYes.PerformClick()
+        Pump(5000, Function() Init.LogOnStatus <> Init.eLogOnStatus.LOGGED_ON)
+    End Sub
+
+    Public Shared Sub EnsureLoggedOn()
+        If Init.LogOnStatus = Init.eLogOnStatus.LOGGED_ON Then Exit Sub
+        Assert.True(LogOn("T0001", "pass1"))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Exchange.Kill()
     End Sub

@@ -13,6 +13,7 @@ Public Class SessionTests
 
     <Fact>
     Public Sub WrongPasswordLeavesTheProgramLoggedOff()
+        ProgramFixture.EnsureLoggedOff()
         Assert.False(ProgramFixture.LogOn("T0001", "wrong"))
         Assert.NotEqual(Init.eLogOnStatus.LOGGED_ON, Init.LogOnStatus)
         Assert.False(ProgramFixture.MainForm.LogOffToolStripMenuItem.Enabled)
@@ -21,6 +22,7 @@ Public Class SessionTests
 
     <Fact>
     Public Sub LogOnDownloadsTheSessionAndLogOffTearsItDown()
+        ProgramFixture.EnsureLoggedOff()
         Assert.True(ProgramFixture.LogOn("T0001", "pass1"))
         Assert.Equal("T0001", Init.TraderCd)
         Assert.True(Init.SeriesArr.Length > 1)
@@ -28,10 +30,7 @@ Public Class SessionTests
         Assert.Equal(Init.SeriesArr(1).SeriesId, Init.MWArr(Utility.FindSeriesId(Init.SeriesArr(1).SeriesId)).SeriesId)
         Assert.True(ProgramFixture.MainForm.LogOffToolStripMenuItem.Enabled)
 
-        Dim LogOff As frmLogOff = Global.NORRANOR.My.MyProject.Forms.frmLogOff
-        LogOff.Show()
-        LogOff.btnYes.PerformClick()
-        ProgramFixture.Pump(5000, Function() Init.LogOnStatus <> Init.eLogOnStatus.LOGGED_ON)
+        ProgramFixture.EnsureLoggedOff()
         Assert.NotEqual(Init.eLogOnStatus.LOGGED_ON, Init.LogOnStatus)
         Assert.False(Init.DownloadFlag)
         Assert.False(ProgramFixture.MainForm.LogOffToolStripMenuItem.Enabled)

@@ -1,0 +1,54 @@
+' Market watch: a watch's configuration saved and reopened through MarketWatchSettings, and the bound rows
+' following MWArr.
+<Collection("Program")>
+Public Class MarketWatchTests
+
+    Friend Shared Function OpenDefaultWatch() As frmMarketwatch
+        ProgramFixture.EnsureLoggedOn()
+        ProgramFixture.MainForm.ReadIsDefaultTrue()
+        ProgramFixture.Pump(500)
+        Return ProgramFixture.MainForm.MdiChildren.OfType(Of frmMarketwatch)().Last()
+    End Function
+
+    Private Shared Function VisibleRows(ByVal MW As frmMarketwatch) As Integer
+        With MW.MainGrid.Sheets(0)
+            Return Enumerable.Range(0, .Rows.Count).Count(Function(i) .Rows(i).Visible)
+        End With
+    End Function
+
+    <Fact>
+    Public Sub SaveAsKeepsZoomAndContractSelectionAndReopens()
+        Dim MW As frmMarketwatch = OpenDefaultWatch()
+        Dim Shown As Integer = VisibleRows(MW)
+        Dim Cfg As New frmWMConfig
+        MW.FillWMConfGeneralTab(Cfg)
+        MW.FillWMConfSeriesGrid(Cfg)
+        MW.FillWMConfColSel(Cfg)
+        MW.FillWMConfColor(Cfg)
+        Cfg.SaveAS = True
+        Cfg.ModiFlag = False
+        Cfg.tmpfrmMW = New frmMarketwatch
+        Cfg.tmpfrmMW.Tag = "MW"
+        Cfg.tmpfrmMW.SaveFrom = MW
+        Cfg.txtMWName.Text = "Test Watch"
+        Cfg.udZoomFactor.Value = 1.5D
+        Cfg.SeriesGrid.Sheets(0).Cells(0, 0).Value = False
+        Dim Hidden As String = Cfg.SeriesGrid.Sheets(0).Cells(0, 4).Text
+
+        Assert.True(Cfg.MakeLineStr())
+        ProgramFixture.Pump(500)
+
+        Dim Saved As Utility.MWClass = New Utility.MarketWatchSettings().GetElementByName("Test Watch")
+        Assert.Equal("1.5", Saved.ZOOMLEVEL.TrimEnd("0"c))
+        Assert.Equal(Hidden, Saved.SEL_SERIES)
+        Assert.Contains(ProgramFixture.MainForm.ToolStripDropDownButton1.DropDownItems.Cast(Of ToolStripItem), Function(I) I.Text = "Test Watch")
+        Assert.True(frmMarketwatch.OpenSavedMW("Test Watch"))
+        ProgramFixture.Pump(500)
+        Dim Reopened As frmMarketwatch = ProgramFixture.MainForm.MdiChildren.OfType(Of frmMarketwatch)().First(Function(F) F.MarketWatchName = "Test Watch")
+        Assert.Equal(Shown - 1, VisibleRows(Reopened))
+        For Each F As Form In ProgramFixture.MainForm.MdiChildren
+            F.Close()
+        Next
+    End Sub
+
+End Class
