@@ -144,6 +144,37 @@ Module Replies
                         PutInt(b, p + 77, Orders.Where(Function(o) o.Open AndAlso o.Side = "S"c AndAlso o.Client = cl AndAlso o.SeriesId = k).Sum(Function(o) o.Pending))
                         PutInt(b, p + 81, Trades.Where(Function(x) x.Sell.Client = cl AndAlso x.SeriesId = k).Sum(Function(x) x.Qty))
                     End Sub, 230, False)
+            Case 1214
+                ' Trader groups 1314 (old protocol, 512 bytes): 21 rows of 20 bytes from 72, the count at 68 and 70.
+                Dim res As New List(Of Byte()), g = Data.Elements("Group").ToList()
+                For n = 0 To g.Count - 1
+                    If n Mod 21 = 0 Then
+                        res.Add(NewFrame(512, 1314))
+                        PutShort(res.Last, 68, If(n = 0, g.Count, 0)) : PutShort(res.Last, 70, If(n = 0, g.Count, 0))
+                    End If
+                    Dim p = 72 + (n Mod 21) * 20
+                    PutInt(res.Last, p, I(g(n), "Id")) : PutInt(res.Last, p + 4, I(g(n), "BuyLimit")) : PutInt(res.Last, p + 8, I(g(n), "SellLimit"))
+                    res.Last()(p + 12) = Asc(S(g(n), "Active")) : PutText(res.Last, p + 13, 7, S(g(n), "Trader"))
+                Next
+                res.Add(Marker(1314))
+                Return res
+            Case 4001, 4002
+                ' Exercisable (4501) and assigned (4502) option positions: 10 rows of 42 bytes.
+                Return Pack(rep, Data.Elements(If(id = 4001, "OptionPosition", "AssignedOption")).Where(Function(e) I(e, "Qty") > 0), 10, 42,
+                    Sub(b, p, e)
+                        PutInt(b, p, I(e, "SeriesId")) : PutText(b, p + 4, 25, S(e, "Client")) : PutInt(b, p + 29, I(e, "Qty"))
+                        b(p + 33) = Asc(S(e, "Type")) : PutTime(b, p + 34, Date.ParseExact(S(e, "Date"), "dd-MM-yyyy", Nothing), 8)
+                    End Sub)
+            Case 4003
+                ' Exercise (4503): takes the quantity off the client's exercisable position.
+                Dim pos = Data.Elements("OptionPosition").FirstOrDefault(Function(e) I(e, "SeriesId") = GetI(r, 70) AndAlso S(e, "Client") = GetS(r, 90, 12).Trim AndAlso I(e, "Qty") >= GetI(r, 74))
+                Dim b = NewFrame(700, 4503)
+                If pos Is Nothing Then
+                    PutInt(b, 59, 2) : PutText(b, 63, 150, "No exercisable position")
+                Else
+                    pos.SetAttributeValue("Qty", I(pos, "Qty") - GetI(r, 74)) : PutText(b, 63, 150, "Exercise of " & GetI(r, 74) & " accepted")
+                End If
+                Return New List(Of Byte()) From {b}
         End Select
         Return Nothing
     End Function
