@@ -18,6 +18,8 @@ Public Class MarketWatchTests
 
     <Fact>
     Public Sub SaveAsKeepsZoomAndContractSelectionAndReopens()
+        Dim ConfigFile As String = IO.Path.Combine(ProgramDir, "MWConfig.xml")
+        Dim Config As String = IO.File.ReadAllText(ConfigFile)
         Dim MW As frmMarketwatch = OpenDefaultWatch()
         Dim Shown As Integer = VisibleRows(MW)
         Dim Cfg As New frmWMConfig
@@ -49,6 +51,7 @@ Public Class MarketWatchTests
         For Each F As Form In ProgramFixture.MainForm.MdiChildren
             F.Close()
         Next
+        IO.File.WriteAllText(ConfigFile, Config)
     End Sub
 
 End Class
