@@ -36,4 +36,37 @@ Public Class SessionTests
         Assert.False(ProgramFixture.MainForm.LogOffToolStripMenuItem.Enabled)
     End Sub
 
+    Private Shared Function ChangePassword(ByVal OldPW As String, ByVal NewPW As String) As String
+        Dim PW As frmChangePW = Global.NORRANOR.My.MyProject.Forms.frmChangePW
+        PW.MenuFlag = True
+        PW.Show()
+        PW.txtOldPW.Text = OldPW
+        PW.txtNewPW.Text = NewPW
+        PW.txtConfirmPW.Text = NewPW
+        PW.btnOK.PerformClick()
+        ChangePassword = PW.lblReplyText.Text
+        PW.Close()
+    End Function
+
+    <Fact>
+    Public Sub ChangedPasswordIsTheOneThatUnlocksTheWorkstation()
+        ProgramFixture.EnsureLoggedOn()
+        Assert.NotEqual("Password changed", ChangePassword("wrong", "pass9"))
+        Assert.Equal("Password changed", ChangePassword("pass1", "pass9"))
+        Try
+            Dim Lock As frmLockWS = Global.NORRANOR.My.MyProject.Forms.frmLockWS
+            Lock.Show()
+            Lock.txtPassword.Text = "pass1"
+            Lock.btnUnlock.PerformClick()
+            Assert.Equal("Invalid Password !", Lock.lblReplyText.Text)
+            Lock.Close()
+            Assert.True(Lock.Visible)
+            Lock.txtPassword.Text = "pass9"
+            Lock.btnUnlock.PerformClick()
+            Assert.False(Lock.Visible)
+        Finally
+            ChangePassword("pass9", "pass1")
+        End Try
+    End Sub
+
 End Class
