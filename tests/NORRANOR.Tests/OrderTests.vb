@@ -38,13 +38,21 @@ Public Class OrderTests
     End Sub
 
     <Fact>
-    Public Sub OrderRestsInThePendingBookAndRemoveCancelsIt()
+    Public Sub OrderRestsInThePendingBookChangeModifiesAndRemoveCancelsIt()
         Main.PendingOrderToolStripMenuItem.PerformClick()
         Dim Book As frmPendingOrders = Global.NORRANOR.My.MyProject.Forms.frmPendingOrders
         Dim Before As Integer = Rows(Book)
         Dim F As frmOrder = Place("B", "OWN", "3", "62000")
         Assert.Contains("accepted", F.lblReplyText.Text)
         Assert.Equal(Before + 1, Rows(Book))
+
+        Book.MainGrid.ActiveSheet.ActiveRowIndex = Before
+        Book.btnChange.PerformClick()
+        Dim Modify As frmOrderMod = Global.NORRANOR.My.MyProject.Forms.frmOrderMod
+        Modify.ipOrdQty.Text = "7"
+        Modify.btnLimit.PerformClick()
+        Dim Sheet = Book.MainGrid.ActiveSheet
+        Assert.True(ProgramFixture.Pump(5000, Function() Enumerable.Range(0, Sheet.ColumnCount).Any(Function(c) Sheet.GetText(Before, c) = "7")))
 
         Book.MainGrid.ActiveSheet.ActiveRowIndex = Before
         Book.btnRemove.PerformClick()
