@@ -258,6 +258,17 @@ Partial Module Utility
 
 #Region " Master loaders "
 
+    ''' <summary>The pipe-separated fields of each line of a book file in PathStr (none if it is missing).</summary>
+    Public Function ReadBook(ByVal FileName As String) As List(Of String())
+        Dim Lines As New List(Of String())
+        If System.IO.File.Exists(Init.PathStr & "\" & FileName) Then
+            For Each LineStr As String In System.IO.File.ReadAllLines(Init.PathStr & "\" & FileName)
+                If LineStr.Trim <> "" Then Lines.Add(LineStr.Split("|"c))
+            Next
+        End If
+        Return Lines
+    End Function
+
     ''' <summary>
     ''' Loads UnderlyingArr from underlying.mas (ULId|Symbol|Name|Close|PrevClose, no header line).
     ''' </summary>
@@ -320,13 +331,10 @@ Partial Module Utility
     ''' UpdateSpotPriceArr writes it) and builds each ticker text. No file gives an empty array.
     ''' </summary>
     Public Sub FillSpotPriceArr()
-        Dim Fld() As String
         Dim Cnt As Integer = 0
 
         ReDim SpotPriceArr(-1)
-        If Not IO.File.Exists(PathStr & "\SPOTPRICE.TXT") Then Exit Sub
-        For Each LineStr As String In IO.File.ReadAllLines(PathStr & "\SPOTPRICE.TXT")
-            Fld = LineStr.Split("|"c)
+        For Each Fld As String() In ReadBook("SPOTPRICE.TXT")
             If Fld.Length >= 6 Then
                 ReDim Preserve SpotPriceArr(Cnt)
                 With SpotPriceArr(Cnt)

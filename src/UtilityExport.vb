@@ -49,6 +49,27 @@ Partial Module Utility
     End Sub
 
     ''' <summary>
+    ''' Prints the selected cells of Grid (frm's MainGrid) through printopts, headed with Title, the
+    ''' member and trader and the time, as the report windows do.
+    ''' </summary>
+    Public Sub PrintGridSelection(ByVal frm As Form, ByVal Grid As FarPoint.Win.Spread.FpSpread, ByVal Title As String)
+        RepHeaderStr = "/fn""Arial""/fz""9""/fb1/fi0/fu0/fk0/l" & Title & " For ( " & MemberCd & " - " & TraderCd & " ) To " & Format(Now(), "dd-MM-yyyy") & ", " & TimeOfDay & _
+                                "/fn""Arial""/fz""9""/fb1/fi0/fu0/fk0/r/p/n"
+        With pi
+            .ColStart = Grid.ActiveSheet.Models.Selection.AnchorColumn
+            .ColEnd = Grid.ActiveSheet.Models.Selection.LeadColumn
+            .RowStart = Grid.ActiveSheet.Models.Selection.AnchorRow
+            .RowEnd = Grid.ActiveSheet.Models.Selection.LeadRow
+            .Header = RepHeaderStr
+        End With
+        If My.Forms.printopts.IsDisposed Then
+            My.Forms.printopts = New printopts
+        End If
+        My.Forms.printopts.printingfrm = frm
+        My.Forms.printopts.StartPage(frm)
+    End Sub
+
+    ''' <summary>
     ''' True when a tick cell holds True. Tick columns without a data type keep it as the text
     ''' "True".
     ''' </summary>

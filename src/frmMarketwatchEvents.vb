@@ -129,19 +129,7 @@ Partial Public Class frmMarketwatch
     End Sub
 
     Private Sub PrintToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintToolStripMenuItem.Click
-        With pi
-            .ColStart = MainGrid.ActiveSheet.Models.Selection.AnchorColumn
-            .ColEnd = MainGrid.ActiveSheet.Models.Selection.LeadColumn
-            .RowStart = MainGrid.ActiveSheet.Models.Selection.AnchorRow
-            .RowEnd = MainGrid.ActiveSheet.Models.Selection.LeadRow
-            RepHeaderStr = "/fn""Arial""/fz""9""/fb1/fi0/fu0/fk0/l" & Me.Text & " For ( " & MemberCd & " - " & TraderCd & " ) To " & Format(Now(), "dd-MM-yyyy") & ", " & TimeOfDay & "/fn""Arial""/fz""9""/fb1/fi0/fu0/fk0/r/p/n"
-            .Header = RepHeaderStr
-        End With
-        If printopts.IsDisposed Then
-            printopts = New printopts
-        End If
-        printopts.printingfrm = Me
-        printopts.StartPage(Me)
+        PrintGridSelection(Me, MainGrid, Me.Text)
     End Sub
 
     ''' <summary>

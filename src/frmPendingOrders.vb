@@ -39,20 +39,13 @@ Public Class frmPendingOrders
     ''' whenever the files change.
     ''' </summary>
     Public Sub RefreshBook()
-        Dim Fld() As String
         tmpTable.Rows.Clear()
-        If System.IO.File.Exists(PathStr & "\" & PendOrdFileName) Then
-            For Each LineStr As String In System.IO.File.ReadAllLines(PathStr & "\" & PendOrdFileName)
-                Fld = LineStr.Split("|"c)
-                If Fld.Length > 13 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(5), Fld(6), Fld(1), Fld(2), Val(Fld(3)) / 100, 0, Fld(8), Fld(4), Fld(9), Fld(10), Fld(7), Fld(13), "N")
-            Next
-        End If
-        If System.IO.File.Exists(PathStr & "\" & PendStockLSFileName) Then
-            For Each LineStr As String In System.IO.File.ReadAllLines(PathStr & "\" & PendStockLSFileName)
-                Fld = LineStr.Split("|"c)
-                If Fld.Length > 13 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(8), "SL", Fld(1), Fld(2), Val(Fld(3)) / 100, Val(Fld(4)) / 100, Fld(5), Fld(6), Fld(12), Fld(9), Fld(11), Fld(13), "Y")
-            Next
-        End If
+        For Each Fld As String() In ReadBook(PendOrdFileName)
+            If Fld.Length > 13 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(5), Fld(6), Fld(1), Fld(2), Val(Fld(3)) / 100, 0, Fld(8), Fld(4), Fld(9), Fld(10), Fld(7), Fld(13), "N")
+        Next
+        For Each Fld As String() In ReadBook(PendStockLSFileName)
+            If Fld.Length > 13 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(8), "SL", Fld(1), Fld(2), Val(Fld(3)) / 100, Val(Fld(4)) / 100, Fld(5), Fld(6), Fld(12), Fld(9), Fld(11), Fld(13), "Y")
+        Next
         tmpTable.DefaultView.Sort = IIf(Clientwise, "Client, Contract", "Contract, Client")
         MainGrid.Sheets(0).DataSource = tmpTable.DefaultView
     End Sub
@@ -153,22 +146,9 @@ Public Class frmPendingOrders
     End Sub
 
     ''' <summary>
-    ''' Prints the selected part of a book grid through printopts, as the report windows do.
+    ''' Prints the selected part of a book grid, titled series-wise or client-wise.
     ''' </summary>
     Friend Shared Sub PrintBook(ByVal frm As Form, ByVal Grid As FarPoint.Win.Spread.FpSpread, ByVal Title As String, ByVal Clientwise As Boolean)
-        RepHeaderStr = "/fn""Arial""/fz""9""/fb1/fi0/fu0/fk0/l" & Title & IIf(Clientwise, "(Clientwise)", "(Serieswise)") & " For ( " & MemberCd & " - " & TraderCd & " ) To " & Format(Now(), "dd-MM-yyyy") & ", " & TimeOfDay & _
-                                "/fn""Arial""/fz""9""/fb1/fi0/fu0/fk0/r/p/n"
-        With pi
-            .ColStart = Grid.ActiveSheet.Models.Selection.AnchorColumn
-            .ColEnd = Grid.ActiveSheet.Models.Selection.LeadColumn
-            .RowStart = Grid.ActiveSheet.Models.Selection.AnchorRow
-            .RowEnd = Grid.ActiveSheet.Models.Selection.LeadRow
-            .Header = RepHeaderStr
-        End With
-        If printopts.IsDisposed Then
-            My.Forms.printopts = New printopts
-        End If
-        printopts.printingfrm = frm
-        printopts.StartPage(frm)
+        PrintGridSelection(frm, Grid, Title & IIf(Clientwise, "(Clientwise)", "(Serieswise)"))
     End Sub
 End Class

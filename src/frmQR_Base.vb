@@ -51,17 +51,6 @@ Public Class frmQR_Base
         Return System.Text.Encoding.UTF8.GetString(ReplyArr, Offset, Len).Trim
     End Function
 
-    ''' <summary>The pipe-separated fields of each line of a book file in PathStr (none if it is missing).</summary>
-    Protected Function ReadBook(ByVal FileName As String) As List(Of String())
-        Dim Lines As New List(Of String())
-        If System.IO.File.Exists(Init.PathStr & "\" & FileName) Then
-            For Each LineStr As String In System.IO.File.ReadAllLines(Init.PathStr & "\" & FileName)
-                If LineStr.Trim <> "" Then Lines.Add(LineStr.Split("|"c))
-            Next
-        End If
-        Return Lines
-    End Function
-
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Set before Close so a query still waiting in btnRefresh_Click leaves its loop.
         ExitFlag = True
@@ -267,18 +256,7 @@ Public Class frmQR_Base
 
     ''' <summary>Prints the selected cells through printopts, headed with the window's caption.</summary>
     Private Sub BtnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnPrint.Click
-        Module1.pi.ColStart = MainGrid.ActiveSheet.Models.Selection.AnchorColumn
-        Module1.pi.ColEnd = MainGrid.ActiveSheet.Models.Selection.LeadColumn
-        Module1.pi.RowStart = MainGrid.ActiveSheet.Models.Selection.AnchorRow
-        Module1.pi.RowEnd = MainGrid.ActiveSheet.Models.Selection.LeadRow
-        Init.RepHeaderStr = "/fn""Arial""/fz""9""/fb1/fi0/fu0/fk0/l" & Me.Text & " For ( " & Init.MemberCd & " - " & Init.TraderCd & " ) To " & Format(Now, "dd-MM-yyyy") & _
-            ", " & TimeOfDay & "/fn""Arial""/fz""9""/fb1/fi0/fu0/fk0/r/p/n"
-        Module1.pi.Header = Init.RepHeaderStr
-        If printopts.IsDisposed = True Then
-            printopts = New printopts()
-        End If
-        printopts.printingfrm = Me
-        printopts.StartPage(Me)
+        Utility.PrintGridSelection(Me, MainGrid, Me.Text)
     End Sub
 
     Private Sub llGrouping_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llGrouping.LinkClicked

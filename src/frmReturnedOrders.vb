@@ -37,20 +37,13 @@ Public Class frmReturnedOrders
     ''' file). Start.ReReadRetPendOrdFile calls this whenever they change.
     ''' </summary>
     Public Sub RefreshBook()
-        Dim Fld() As String
         tmpTable.Rows.Clear()
-        If System.IO.File.Exists(PathStr & "\" & RetOrdFileName) Then
-            For Each LineStr As String In System.IO.File.ReadAllLines(PathStr & "\" & RetOrdFileName)
-                Fld = LineStr.Split("|"c)
-                If Fld.Length > 13 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(9), Fld(10), Fld(1), Fld(2), Val(Fld(3)) / 100, 0, Fld(5), Fld(6), Fld(12), Fld(7), Fld(11), Fld(13), GetReasonForRetOrd(Val(Fld(4))), "N", LineStr)
-            Next
-        End If
-        If System.IO.File.Exists(PathStr & "\" & RetStockLSFileName) Then
-            For Each LineStr As String In System.IO.File.ReadAllLines(PathStr & "\" & RetStockLSFileName)
-                Fld = LineStr.Split("|"c)
-                If Fld.Length > 14 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(9), "SL", Fld(1), Fld(2), Val(Fld(3)) / 100, Val(Fld(4)) / 100, Fld(6), Fld(7), Fld(13), Fld(10), Fld(12), Fld(14), GetReasonForRetOrd(Val(Fld(5))), "Y", LineStr)
-            Next
-        End If
+        For Each Fld As String() In ReadBook(RetOrdFileName)
+            If Fld.Length > 13 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(9), Fld(10), Fld(1), Fld(2), Val(Fld(3)) / 100, 0, Fld(5), Fld(6), Fld(12), Fld(7), Fld(11), Fld(13), GetReasonForRetOrd(Val(Fld(4))), "N", String.Join("|", Fld))
+        Next
+        For Each Fld As String() In ReadBook(RetStockLSFileName)
+            If Fld.Length > 14 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(9), "SL", Fld(1), Fld(2), Val(Fld(3)) / 100, Val(Fld(4)) / 100, Fld(6), Fld(7), Fld(13), Fld(10), Fld(12), Fld(14), GetReasonForRetOrd(Val(Fld(5))), "Y", String.Join("|", Fld))
+        Next
         tmpTable.DefaultView.Sort = IIf(Clientwise, "Client, Contract", "Contract, Client")
         MainGrid.Sheets(0).DataSource = tmpTable.DefaultView
     End Sub

@@ -35,14 +35,10 @@ Public Class frmTradeBook
     ''' Re-reads the trade file. Start.ReReadTradeFile calls this after every trade.
     ''' </summary>
     Public Sub RefreshBook()
-        Dim Fld() As String
         tmpTable.Rows.Clear()
-        If System.IO.File.Exists(PathStr & "\" & TradeFileName) Then
-            For Each LineStr As String In System.IO.File.ReadAllLines(PathStr & "\" & TradeFileName)
-                Fld = LineStr.Split("|"c)
-                If Fld.Length > 14 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(11), Fld(2), Val(Fld(3)) / 100, Fld(1), Fld(5), Fld(8), Fld(6), Fld(14))
-            Next
-        End If
+        For Each Fld As String() In ReadBook(TradeFileName)
+            If Fld.Length > 14 Then tmpTable.Rows.Add(Fld(0), GetSeriesCode(Val(Fld(0))), Fld(11), Fld(2), Val(Fld(3)) / 100, Fld(1), Fld(5), Fld(8), Fld(6), Fld(14))
+        Next
         tmpTable.DefaultView.Sort = IIf(Clientwise, "CounterParty, Contract", "Contract, CounterParty")
         MainGrid.Sheets(0).DataSource = tmpTable.DefaultView
     End Sub

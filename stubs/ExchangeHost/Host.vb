@@ -170,7 +170,7 @@ Module Host
         c.Send(Marker(reply))
     End Sub
 
-    ' Log-on 1001 -> 1501 (BRIEF protocol decisions).
+    ' Log-on 1001 -> 1501: trader status @230, dealer type @231, session @235, server time @239, message @247.
     Sub LogOn(c As Conn, r() As Byte)
         Dim m = GetS(r, 70, 10), t = GetS(r, 80, 10)
         Dim tr = FindTrader(t)
