@@ -111,10 +111,9 @@ Partial Module Utility
     ''' 70; callers write their single parameter there.
     ''' </summary>
     Public Function GetSendArr_New(ByVal MsgType As Integer) As Byte()
-        Dim SendArr(ReqPacketSize - 1) As Byte
-        Array.Copy(GetInt2ByteArr(MsgType), 0, SendArr, 0, 4)
-        Array.Copy(System.Text.Encoding.ASCII.GetBytes(Left(Init.MemberCd, 10).PadRight(10)), 0, SendArr, 8, 10)
-        Array.Copy(System.Text.Encoding.ASCII.GetBytes(Left(Init.TraderCd, 10).PadRight(10)), 0, SendArr, 18, 10)
+        Dim SendArr() As Byte = GetSendArr(MsgType)
+        Array.Copy(System.Text.Encoding.ASCII.GetBytes(PadR(Init.MemberCd, 10)), 0, SendArr, 8, 10)
+        Array.Copy(System.Text.Encoding.ASCII.GetBytes(PadR(Init.TraderCd, 10)), 0, SendArr, 18, 10)
         Return SendArr
     End Function
 

@@ -65,7 +65,6 @@ Partial Module Utility
         If My.Forms.printopts.IsDisposed Then
             My.Forms.printopts = New printopts
         End If
-        My.Forms.printopts.printingfrm = frm
         My.Forms.printopts.StartPage(frm)
     End Sub
 

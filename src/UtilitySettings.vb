@@ -78,7 +78,7 @@ Partial Module Utility
         For i = 0 To MWColArr.Length - 1
             ' The reader drops the last two characters for the name and takes the last as shown.
             MW.SEL_COLUMNS &= IIf(i = 0, "", ",") & MWColArr(i).ColName & ":1"
-            MW.SetVal(MWColArr(i).ColName, ",,0,0,0,0,0,0,0,0,0,255,255,255,255,255,255,255,255,255," & MWColArr(i).ColWidth & ",N")
+            MW.SetVal(MWColArr(i).ColName, NoColorRuleStr(MWColArr(i).ColWidth))
         Next
         MW.SortStr1 = ""
         MW.SortStr2 = ""
@@ -86,6 +86,11 @@ Partial Module Utility
         MW.SortStr4 = ""
         MWSettingsInstance.AddElement(MW)
     End Sub
+
+    ''' <summary>A market watch column's colour element with no rule: black on white, the given width.</summary>
+    Public Function NoColorRuleStr(ByVal ColWidth As Integer) As String
+        Return ",,0,0,0,0,0,0,0,0,0,255,255,255,255,255,255,255,255,255," & ColWidth & ",N"
+    End Function
 
     ''' <summary>Loads the per-product alert settings of AlertGridSet.xml into AlertSetArr.</summary>
     Public Sub ReadAlertSetToArr()

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Asset View: the underlying assets the program holds in AssetViewArr (slot 0 is empty), filled by
-''' the asset details download (DL_AssetDet) and the 1714/1716 broadcasts (UpdateAssetViewArr).
+''' the asset details download (DL_AssetDet, run on each refresh) and the 1714/1716 broadcasts
+''' (UpdateAssetViewArr).
 ''' Values and percentages arrive raw (x 100).
 ''' </summary>
 Public Class frmAssetView
@@ -19,6 +20,9 @@ Public Class frmAssetView
     End Sub
 
     Public Overrides Sub FillGridData(ByVal ReplyArr() As Byte)
+        Dim DLForm As New frmDownload
+        DLForm.DL_AssetDet()
+        DLForm.Dispose()
         tmpTable.Rows.Clear()
         If Init.AssetViewArr Is Nothing Then Exit Sub
         For i As Integer = 1 To UBound(Init.AssetViewArr)

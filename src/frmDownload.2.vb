@@ -58,6 +58,7 @@ Partial Public Class frmDownload
         DL_RetSLOrd()
 
         DL_News()
+        DL_Spot()
         DL_SupportingInformation()
         DL_ClientCategoryDetails()
 
@@ -96,7 +97,7 @@ Partial Public Class frmDownload
 
         UMSRouteObj = New UMSRoute
         CurrReq = eReqName.GetSpotPrice
-        UMSRouteObj.RegisterUMSType(RegMsg.eMessageType.GetSpotPrice) ' Add to the UMSRoute type based on what is registered above.
+        UMSRouteObj.RegisterUMSType(7505) ' The end marker of the reply id in CurrReq ends the wait.
 
         ' Temporary hook to a container
         Init.NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)
@@ -120,8 +121,8 @@ Partial Public Class frmDownload
             ExitFlag = False
             DataAvailableFlag = False
 
-            ' The loop ends only when the accumulated bytes total exactly 72. DoEvents keeps the
-            ' message pump running so the reply can be delivered meanwhile.
+            ' The loop ends when the reply's end marker arrives or the accumulated bytes total exactly
+            ' 72. DoEvents keeps the message pump running so the reply can be delivered meanwhile.
             Do Until ExitFlag = True
 
                 If Me.Tag.GetType().IsArray Then

@@ -493,7 +493,7 @@ Partial Public Class frmDownload
 
 	End Sub
 
-	Private Sub DL_AssetDet()
+	Friend Sub DL_AssetDet()
 		Dim ReqArr(-1), ReplyArr(-1), ReplyArrTmp() As Byte
 		Dim ActLen As Integer
 		Dim InitialArr(-1) As Byte

@@ -13,13 +13,10 @@ Public Class frmMWBBOSpread
 
     Private Sub frmMWBBOSpread_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The near month is the bought leg of a spread and the far month the sold one.
-        If Init.SpreadSeriesArr IsNot Nothing Then
-            For Each SprSeries In Init.SpreadSeriesArr
-                If SprSeries.SpreadSeriesId = SeriesId Then
-                    BuySeriesId = SprSeries.NrMthSeriesId
-                    SellSeriesId = SprSeries.FrMthSeriesId
-                End If
-            Next
+        Dim Idx As Integer = GetSpreadSeriesIndex(SeriesId)
+        If Idx >= 0 Then
+            BuySeriesId = Init.SpreadSeriesArr(Idx).NrMthSeriesId
+            SellSeriesId = Init.SpreadSeriesArr(Idx).FrMthSeriesId
         End If
     End Sub
 

@@ -415,12 +415,12 @@ Partial Public Class frmOrder
         Array.Copy(GetInt2ByteArr(CInt(Price * 100)), 0, SendArr, 78, 4)
         Array.Copy(GetInt2ByteArr(CInt(TrigPrice * 100)), 0, SendArr, 82, 4)
         Array.Copy(GetInt2ByteArr(Qty), 0, SendArr, 86, 4)
-        Array.Copy(System.Text.Encoding.ASCII.GetBytes(Strings.Left(ClientCode & Space(12), 12) & Strings.Left(Retention & Space(3), 3)), 0, SendArr, 90, 15)
+        Array.Copy(System.Text.Encoding.ASCII.GetBytes(PadR(ClientCode, 12) & PadR(Retention, 3)), 0, SendArr, 90, 15)
         Array.Copy(GetShort2ByteArr(Days), 0, SendArr, 105, 2)
         SendArr(107) = Asc(BuySell)
         SendArr(108) = Asc(ClientType & "N")
         SendArr(117) = Asc(IIf(OrdType = "P", "P", "L"))
-        Array.Copy(System.Text.Encoding.ASCII.GetBytes(Strings.Left(OrdId & Space(25), 25)), 0, SendArr, 118, 25)
+        Array.Copy(System.Text.Encoding.ASCII.GetBytes(PadR(OrdId, 25)), 0, SendArr, 118, 25)
         Return SendArr
     End Function
 

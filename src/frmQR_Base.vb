@@ -43,11 +43,11 @@ Public Class frmQR_Base
     End Sub
 
     ''' <summary>Offset of row RecNo (from 1) of a reply with RowsPerPkt rows of RowLen bytes from 232 in each packet.</summary>
-    Protected Function RowOffset(ByVal RecNo As Integer, ByVal RowLen As Integer, ByVal RowsPerPkt As Integer) As Integer
+    Protected Shared Function RowOffset(ByVal RecNo As Integer, ByVal RowLen As Integer, ByVal RowsPerPkt As Integer) As Integer
         Return ((RecNo - 1) \ RowsPerPkt) * Init.RepPacketSize_New + Init.PayloadStart + 2 + ((RecNo - 1) Mod RowsPerPkt) * RowLen
     End Function
 
-    Protected Function GetText(ByVal ReplyArr() As Byte, ByVal Offset As Integer, ByVal Len As Integer) As String
+    Protected Shared Function GetText(ByVal ReplyArr() As Byte, ByVal Offset As Integer, ByVal Len As Integer) As String
         Return System.Text.Encoding.UTF8.GetString(ReplyArr, Offset, Len).Trim
     End Function
 

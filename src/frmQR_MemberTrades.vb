@@ -25,14 +25,14 @@ Public Class frmQR_MemberTrades
         Dim Trd As tQueryTrade
         Dim Off As Integer
         For RecNo As Integer = 1 To Utility.GetDLRows_New(ReplyArr, Init.PayloadStart)
-            Off = ((RecNo - 1) \ 4) * Init.RepPacketSize_New + 232 + ((RecNo - 1) Mod 4) * 106
+            Off = RowOffset(RecNo, 106, 4)
             Trd.SeriesId = Utility.GetNumber(ReplyArr, Off, 4)
-            Trd.TradeNo = System.Text.Encoding.UTF8.GetString(ReplyArr, Off + 4, 25).Trim
+            Trd.TradeNo = GetText(ReplyArr, Off + 4, 25)
             Trd.Qty = Utility.GetNumber(ReplyArr, Off + 29, 4)
             Trd.Price = Utility.GetNumber(ReplyArr, Off + 33, 4) / 100
-            Trd.OrderId = System.Text.Encoding.UTF8.GetString(ReplyArr, Off + 37, 25).Trim
-            Trd.TraderCd = System.Text.Encoding.UTF8.GetString(ReplyArr, Off + 62, 10).Trim
-            Trd.ClientCd = System.Text.Encoding.UTF8.GetString(ReplyArr, Off + 72, 25).Trim
+            Trd.OrderId = GetText(ReplyArr, Off + 37, 25)
+            Trd.TraderCd = GetText(ReplyArr, Off + 62, 10)
+            Trd.ClientCd = GetText(ReplyArr, Off + 72, 25)
             Trd.BuySell = Chr(ReplyArr(Off + 97))
             Trd.TradeTime = Mid(Utility.GetTimeStr(System.Text.Encoding.UTF8.GetString(ReplyArr, Off + 98, 8)), 12, 8)
             Trades.Add(Trd)

@@ -216,7 +216,7 @@ Public Class frmWMConfig
             SrcMW = IIf(tmpfrmMW.SaveFrom Is Nothing, tmpfrmMW, tmpfrmMW.SaveFrom)
             ColorStrArr(Idx) = SrcMW.ColorArr(Idx)
             If ColorStrArr(Idx) Is Nothing Then
-                ColorStrArr(Idx) = ",,0,0,0,0,0,0,0,0,0,255,255,255,255,255,255,255,255,255," & Init.MWColArr(Idx).ColWidth & ",N"
+                ColorStrArr(Idx) = NoColorRuleStr(Init.MWColArr(Idx).ColWidth)
             End If
         End If
         Return ColorStrArr(Idx)

@@ -1,5 +1,5 @@
 ' Stand-in for the exchange (connection allocator, trading server, broadcast feed), which can't be had here.
-' Downloads and queries (3xxx -> 3xxx + 500), built from ExchangeHost.xml and the orders and trades so far.
+' Downloads and queries (3xxx -> 3xxx + 500, old-protocol 1xxx -> 1xxx + 100), built from ExchangeHost.xml and the orders and trades so far.
 Module Replies
     ' The packets of one reply; Nothing for a request id it does not know.
     Function Download(c As Conn, id As Integer, r() As Byte) As List(Of Byte())
@@ -145,19 +145,30 @@ Module Replies
                         PutInt(b, p + 81, Trades.Where(Function(x) x.Sell.Client = cl AndAlso x.SeriesId = k).Sum(Function(x) x.Qty))
                     End Sub, 230, False)
             Case 1214
-                ' Trader groups 1314 (old protocol, 512 bytes): 21 rows of 20 bytes from 72, the count at 68 and 70.
-                Dim res As New List(Of Byte()), g = Data.Elements("Group").ToList()
-                For n = 0 To g.Count - 1
-                    If n Mod 21 = 0 Then
-                        res.Add(NewFrame(512, 1314))
-                        PutShort(res.Last, 68, If(n = 0, g.Count, 0)) : PutShort(res.Last, 70, If(n = 0, g.Count, 0))
-                    End If
-                    Dim p = 72 + (n Mod 21) * 20
-                    PutInt(res.Last, p, I(g(n), "Id")) : PutInt(res.Last, p + 4, I(g(n), "BuyLimit")) : PutInt(res.Last, p + 8, I(g(n), "SellLimit"))
-                    res.Last()(p + 12) = Asc(S(g(n), "Active")) : PutText(res.Last, p + 13, 7, S(g(n), "Trader"))
-                Next
-                res.Add(Marker(1314))
-                Return res
+                ' Trader groups 1314 (old protocol): 21 rows of 20 bytes.
+                Return OldPack(1314, Data.Elements("Group"), 21, 20,
+                    Sub(b, p, g)
+                        PutInt(b, p, I(g, "Id")) : PutInt(b, p + 4, I(g, "BuyLimit")) : PutInt(b, p + 8, I(g, "SellLimit"))
+                        b(p + 12) = Asc(S(g, "Active")) : PutText(b, p + 13, 7, S(g, "Trader"))
+                    End Sub)
+            Case 1470
+                ' Asset details 1570 (old protocol), 22 rows of 20 bytes as saveAssetDet reads them: asset id, value
+                ' (raw), applied IM % x 100 (the largest blocking % of its products) and the OR IM % as bytes 12/13.
+                Return OldPack(1570, Data.Elements("Underlying"), 22, 20,
+                    Sub(b, p, u)
+                        Dim im = Data.Elements("Product").Where(Function(e) I(e, "AssetId") = I(u, "Id")).Select(Function(e) I(e, "Blocking")).DefaultIfEmpty(0).Max()
+                        PutInt(b, p, I(u, "Id")) : PutInt(b, p + 4, SpotPrice(u)) : PutInt(b, p + 8, im * 100) : b(p + 12) = 11 : b(p + 13) = im
+                    End Sub)
+            Case 1417
+                ' Spot prices 1517 (old protocol), 7 rows of 56 bytes as saveSpot reads them: asset id, price (raw),
+                ' trend against the previous close, time and date, code, and the delivery centre of its first contract.
+                Return OldPack(1517, Data.Elements("Underlying"), 7, 56,
+                    Sub(b, p, u)
+                        Dim v = SpotPrice(u), pc = CInt(Val(S(u, "PrevClose")) * 100), k = Contracts.First(Function(x) x.Asset = I(u, "Id"))
+                        PutInt(b, p, I(u, "Id")) : PutInt(b, p + 4, v) : b(p + 8) = Asc(If(v > pc, "U", If(v < pc, "D", "S")))
+                        PutTime(b, p + 9, Now, 8) : PutText(b, p + 17, 8, S(u, "Code"))
+                        PutText(b, p + 25, 31, S(Data.Elements("Lookup").FirstOrDefault(Function(e) S(e, "Name") = "MAST_DeliCenter" AndAlso S(e, "Code") = S(k.X, "DeliCentre")), "Value"))
+                    End Sub)
             Case 4001, 4002
                 ' Exercisable (4501) and assigned (4502) option positions: 10 rows of 42 bytes.
                 Return Pack(rep, Data.Elements(If(id = 4001, "OptionPosition", "AssignedOption")).Where(Function(e) I(e, "Qty") > 0), 10, 42,
@@ -196,6 +207,27 @@ Module Replies
             w(res(res.Count - 1), start + (n Mod per) * size, list(n))
         Next
         Return res
+    End Function
+
+    ' Rows into 512-byte old-protocol packets: per rows of size bytes from 72, the total row count (Int16 @68 and
+    ' @70) in the first packet only, then the reply's end marker.
+    Function OldPack(Of T)(reply As Integer, items As IEnumerable(Of T), per As Integer, size As Integer, w As Action(Of Byte(), Integer, T)) As List(Of Byte())
+        Dim list = items.ToList(), res As New List(Of Byte())
+        For n = 0 To list.Count - 1
+            If n Mod per = 0 Then
+                res.Add(NewFrame(512, reply))
+                PutShort(res.Last, 68, If(n = 0, list.Count, 0)) : PutShort(res.Last, 70, If(n = 0, list.Count, 0))
+            End If
+            w(res.Last, 72 + (n Mod per) * size, list(n))
+        Next
+        res.Add(Marker(reply))
+        Return res
+    End Function
+
+    ' An underlying's value (raw, x 100): the last price traded this session in its contracts, else its close.
+    Function SpotPrice(u As XElement) As Integer
+        Dim t = Trades.LastOrDefault(Function(x) FindContract(x.SeriesId).Asset = I(u, "Id"))
+        Return If(t Is Nothing, CInt(Val(S(u, "Close")) * 100), t.Price)
     End Function
 
     ' 3555 market picture (eMktPicQryReply) from the record at 234.

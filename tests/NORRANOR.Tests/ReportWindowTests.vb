@@ -37,6 +37,8 @@ Public Class ReportWindowTests
     <InlineData("OptExeToolStripMenuItem", "frmOptionExercise", 1)>
     <InlineData("AssOptToolStripMenuItem", "frmAssignedOptions", 1)>
     <InlineData("ExchangeMessagesToolStripMenuItem", "frmNewsHeadLines", 2)>
+    <InlineData("AssetViewToolStripMenuItem", "frmAssetView", 3)>
+    <InlineData("SpotPriceToolStripMenuItem", "frmSpotPriceWindow", 3)>
     Public Sub WindowFillsFromTheSession(ByVal MenuItem As String, ByVal FormName As String, ByVal MinRows As Integer)
         EnsureOrdersAndTrades()
         Dim Item = GetType(Start).GetProperty(MenuItem, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
@@ -49,6 +51,22 @@ Public Class ReportWindowTests
         Assert.NotNull(Window)
         Assert.True(Window.tmpTable.Rows.Count >= MinRows, FormName & " has " & Window.tmpTable.Rows.Count & " rows")
         Assert.True(Window.tmpTable.Columns.Count > 1)
+        Window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TMLimitUtilisationCountsANewOpenOrder()
+        EnsureOrdersAndTrades()
+        ProgramFixture.MainForm.TMsUtilizationToolStripMenuItem.PerformClick()
+        Dim Window As frmQR_TMLimitUtilization = Global.NORRANOR.My.MyProject.Forms.frmQR_TMLimitUtilization
+        Dim Sheet = Window.MainGrid.ActiveSheet
+        Assert.True(ProgramFixture.Pump(10000, Function() Sheet.RowCount > 0 AndAlso Sheet.GetText(0, 2).Trim = "T0001"))
+        Dim Before As Decimal = CDec(Sheet.GetText(0, 4))
+
+        OrderTests.Place("B", "C0002", "2", "60000").Close()
+        Window.btnRefresh.PerformClick()
+
+        Assert.True(ProgramFixture.Pump(10000, Function() CDec(Sheet.GetText(0, 4)) = Before + 120000D))
         Window.Close()
     End Sub
 
