@@ -1,4 +1,4 @@
-' Start's own jobs on the session's broadcasts: alerts, the market-trades ticker and the saved layout.
+' Start's own jobs on the session's broadcasts: alerts, the market-trades ticker, printed trade slips and the saved layout.
 <Collection("Program")>
 Public Class ViewTests
 
@@ -64,6 +64,20 @@ Public Class ViewTests
             F.Close()
         Next
         Main.SaveLayoutOnExitToolStripMenuItem.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub PrintTradesOnlinePrintsTheSlipOfATrade()
+        ProgramFixture.EnsureLoggedOn()
+        Dim Printed As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim Before As Integer = If(IO.Directory.Exists(Printed), IO.Directory.GetFiles(Printed).Length, 0)
+        Main.PrintTradeOnlineToolStripMenuItem.PerformClick()
+        Try
+            Trade("62500")
+            Assert.True(ProgramFixture.Pump(15000, Function() IO.Directory.Exists(Printed) AndAlso IO.Directory.GetFiles(Printed).Length > Before))
+        Finally
+            Main.PrintTradeOnlineToolStripMenuItem.PerformClick()
+        End Try
     End Sub
 
 End Class
