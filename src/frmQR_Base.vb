@@ -66,7 +66,8 @@ Public Class frmQR_Base
     Private Sub frmQR_Base_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Utility.setFormPosition(Me)
         SetColor()
-        DefineColumns()
+        ' A window shown again (a default instance's ShowDialog) keeps its columns.
+        If tmpTable.Columns.Count = 0 Then DefineColumns()
         If PacketRequestId <> 0 Then
             UMSRouteObj.RegisterUMSType(7505)
             Init.NIML_MsgBridge.UMSRouteRegister.Add(UMSRouteObj)

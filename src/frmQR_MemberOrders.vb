@@ -1,6 +1,6 @@
 ''' <summary>
 ''' TM's Pending Orders: the pending orders the program keeps (PendOrdFileName and, for stop-loss
-''' orders, PendStockLSFileName; the columns as protocol §3.3 and frmPendingOrders read them).
+''' orders, PendStockLSFileName; the columns as frmPendingOrders reads them).
 ''' </summary>
 Public Class frmQR_MemberOrders
 

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Product Master: the products the download holds (ProdArr, from product.mas; slot 0 is empty), as
-''' Contract Master shows SeriesArr.
+''' Contract Master shows SeriesArr, with the tick size in rupees.
 ''' </summary>
 Public Class frmQR_ProductMaster
 
@@ -16,10 +16,13 @@ Public Class frmQR_ProductMaster
     End Sub
 
     Public Overrides Sub FillGridData(ByVal ReplyArr() As Byte)
+        Dim PriceDenom As Integer
         tmpTable.Rows.Clear()
         For i As Integer = 1 To UBound(Init.ProdArr)
+            ' The tick size arrives in paise; shown in rupees, by the price denominator of the product's contracts.
+            PriceDenom = Init.SeriesArr.Where(Function(S) S.ProdArrIdx = i).Select(Function(S) S.PriceDenom).DefaultIfEmpty(100).Max()
             With Init.ProdArr(i)
-                tmpTable.Rows.Add(.AssetCode, .ProdCode, .ISIN, .TickSize, .PQFactStr, .TreadingUnit, .BlockingPerc, .ProdId)
+                tmpTable.Rows.Add(.AssetCode, .ProdCode, .ISIN, .TickSize / PriceDenom, .PQFactStr, .TreadingUnit, .BlockingPerc, .ProdId)
             End With
         Next
     End Sub

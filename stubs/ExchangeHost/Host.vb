@@ -1,6 +1,6 @@
 ' Stand-in for the exchange (connection allocator, trading server, broadcast feed), which can't be had here.
 ' It listens on 127.0.0.1 only, on the ports in ExchangeHost.xml, and answers from that file and from what
-' happened since it started. Frames follow /work/shared/notes/protocol.md and the project's protocol decisions.
+' happened since it started. Its frames are laid out as the program's own readers take them apart.
 Module Host
     Public Gate As New Object
     Public Data As XElement
@@ -72,7 +72,8 @@ Module Host
         t.Start()
     End Sub
 
-    ' Port allocator (protocol.md 2.2): greeting, the 24-byte request 1000|member|trader, then the addresses.
+    ' Port allocator, as Start.OpenPMBConnection and Start.TempTCP_OnDataArrival read it: a 128-byte greeting,
+    ' the 24-byte request 1000|member|trader, then 256 bytes with the trading and broadcast addresses.
     Sub Allocate(s As System.Net.Sockets.Socket)
         Try
             Dim r1(127) As Byte
@@ -344,7 +345,7 @@ Module Host
     End Sub
 End Module
 
-' One client connection with its own writer: one frame per send, at least Pace ms apart (protocol.md 1.6).
+' One client connection with its own writer: one frame per send, at least Pace ms apart.
 Class Conn
     Public Member As String = "", Trader As String = ""
     Dim Sock As System.Net.Sockets.Socket

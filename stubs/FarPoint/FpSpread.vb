@@ -482,6 +482,11 @@ Namespace FarPoint.Win.Spread
             Return MyBase.IsInputKey(keyData)
         End Function
 
+        ' Typed characters go to the grid (KeyPress), not to the form's button mnemonics.
+        Protected Overrides Function IsInputChar(charCode As Char) As Boolean
+            Return True
+        End Function
+
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If e.Handled Then Return

@@ -70,4 +70,74 @@ Public Class ReportWindowTests
         Window.Close()
     End Sub
 
+    <Fact>
+    Public Sub TypingInTheGridFindsTheRowAndLeavesTheWindowOpen()
+        EnsureOrdersAndTrades()
+        ProgramFixture.MainForm.AssetViewToolStripMenuItem.PerformClick()
+        Dim Window As frmAssetView = Global.NORRANOR.My.MyProject.Forms.frmAssetView
+        Assert.True(ProgramFixture.Pump(10000, Function() Window.tmpTable.Rows.Count >= 3))
+        ' A typed "c" as the message loop hands it on: first to PreProcessMessage, then, if not taken there, to the grid.
+        Dim Typed As Message = Message.Create(Window.MainGrid.Handle, &H102, New IntPtr(AscW("c"c)), IntPtr.Zero)
+        If Not Window.MainGrid.PreProcessMessage(Typed) Then Window.MainGrid.WindowTarget.OnMessage(Typed)
+        ProgramFixture.Pump(500)
+        Assert.True(Window.Visible)
+        Assert.Equal("COTTON", Window.MainGrid.Sheets(0).GetText(Window.MainGrid.Sheets(0).ActiveRowIndex, 0))
+        Window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProductMasterShowsTheTickSizeInRupeesAsContractMaster()
+        ProgramFixture.EnsureLoggedOn()
+        ProgramFixture.MainForm.ProductMasterToolStripMenuItem.PerformClick()
+        Dim Window As frmQR_ProductMaster = Global.NORRANOR.My.MyProject.Forms.frmQR_ProductMaster
+        Assert.True(ProgramFixture.Pump(10000, Function() Window.tmpTable.Rows.Count >= 3))
+        For Each Row As DataRow In Window.tmpTable.Rows
+            Assert.Equal(Init.SeriesArr.First(Function(S) S.ProdId = Row("ProdId")).TickSize, Row("TickSize"))
+        Next
+        Window.Close()
+    End Sub
+
+    ''' <summary>Admin > Trader Group, shown twice in a row (a modal default instance), in the log-in session.</summary>
+    <Fact>
+    Public Sub TraderGroupShowsEachTradersGroupEachTimeItOpens()
+        ProgramFixture.EnsureLoggedOn()
+        Dim Session As Integer = Init.CurrSess, TraderId As String = Init.Def_Trade_Id
+        Dim Failure As Exception = Nothing
+        Dim Catcher As Threading.ThreadExceptionEventHandler = Sub(s, e) Failure = e.Exception
+        Init.CurrSess = 2
+        Init.Def_Trade_Id = Init.Def_Trad_Mem_Id
+        AddHandler Application.ThreadException, Catcher
+        Try
+            For Showing As Integer = 1 To 2
+                Dim Groups As New Dictionary(Of String, Integer)
+                Dim Watcher As New Timer With {.Interval = 200}
+                Dim Started As Date = Now
+                ' Once the window has shown its rows, or after 15 s, the groups are read and the dialogs closed.
+                AddHandler Watcher.Tick, Sub()
+                                             Dim Window As frmTraderGroupNew = Global.NORRANOR.My.MyProject.Forms.frmTraderGroupNew
+                                             Dim Rows = Window.tmpTable.Rows.Cast(Of DataRow)().Where(Function(R) Not IsDBNull(R("GroupId"))).ToList()
+                                             Dim Filled As Boolean = Window.Visible AndAlso Window.btnRefresh.Enabled AndAlso Rows.Count >= 2
+                                             If Not Filled AndAlso Now < Started.AddSeconds(15) Then Exit Sub
+                                             Watcher.Stop()
+                                             For Each R As DataRow In Rows.Where(Function(x) Filled)
+                                                 Groups(R("TraderCd")) = R("GroupId")
+                                             Next
+                                             For Each F As Form In Application.OpenForms.Cast(Of Form)().Where(Function(M) M.Modal).ToList()
+                                                 F.Close()
+                                             Next
+                                         End Sub
+                Watcher.Start()
+                ProgramFixture.MainForm.TraderToolStripMenuItem.PerformClick()
+                Watcher.Stop()
+                Assert.Null(Failure)
+                Assert.Equal(1, Groups("T0001"))
+                Assert.Equal(2, Groups("T0002"))
+            Next
+        Finally
+            RemoveHandler Application.ThreadException, Catcher
+            Init.CurrSess = Session
+            Init.Def_Trade_Id = TraderId
+        End Try
+    End Sub
+
 End Class
