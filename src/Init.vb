@@ -300,6 +300,7 @@ Public Module Init
     Public Structure tUnderlying
         Dim ULId As Integer
         Dim AssetCode As String
+        Dim ClosePrice As Decimal
     End Structure
 
     Public Structure tIniField

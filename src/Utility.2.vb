@@ -645,8 +645,16 @@ Partial Module Utility
 
     End Function
 
+    ''' <summary>
+    ''' Puts each underlying's close (underlying.mas, in rupees) into AssetValue of the market-watch rows of
+    ''' that asset, in the row's price units (x PriceDenom), as FillGrid reads it.
+    ''' </summary>
     Public Function UpdateAssetCloseInMWArr() As Boolean
-
+        For i As Integer = 1 To Init.MWArr.GetLength(0) - 1
+            For Each UL As Init.tUnderlying In Init.UnderlyingArr
+                If UL.ULId = Init.MWArr(i).AssetId Then Init.MWArr(i).AssetValue = UL.ClosePrice * Init.SeriesArr(i).PriceDenom
+            Next
+        Next
         Return True
     End Function
     Public Sub FillMktWatchArr()

@@ -291,7 +291,7 @@ Partial Module Utility
         MWColArr(19).ColType = eMWColType.CHARACTER
         MWColArr(19).ColSubType = eMWColSubType.STATIC_VAL
         MWColArr(19).ColWidth = 100
-        MWColArr(19).ColCurrIdx = 18
+        MWColArr(19).ColCurrIdx = 19
         MWColArr(19).ColDataSize = 15
         MWColArr(19).ColDataType = "System.String"
         MWColArr(19).ColVisible = True

@@ -282,6 +282,7 @@ Partial Module Utility
                 ReDim Preserve UnderlyingArr(Cnt)
                 UnderlyingArr(Cnt).ULId = Val(Fld(0))
                 UnderlyingArr(Cnt).AssetCode = Fld(1)
+                UnderlyingArr(Cnt).ClosePrice = Val(Fld(3))
                 Cnt += 1
             End If
         Next

@@ -275,6 +275,7 @@ Partial Public Class frmMarketwatch
 
             MainGrid.Sheets(0).DataSource = tmpDataView
             ConfMainGrid()
+            MainGrid.Sheets(0).FrozenColumnCount = Val(e1.FROZENCOLS)
 
             Dim col As DataColumn
 

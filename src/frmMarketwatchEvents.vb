@@ -76,6 +76,8 @@ Partial Public Class frmMarketwatch
         Dim i, VisCols As Integer
         Start.ALOStartTime = Now
         SetAsDefToolStripMnuItem.Checked = DefFlag
+        ' The configuration dialogs work on the shared MWColArr: this window's columns.
+        MyMWColArr.CopyTo(Init.MWColArr, 0)
         ' The combo counts visible frozen columns, as cmbFrozenColumns_SelectedIndexChanged does.
         With MainGrid.ActiveSheet
             For i = 0 To .FrozenColumnCount - 1
