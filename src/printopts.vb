@@ -25,10 +25,13 @@ Public Class printopts
 
     Private Sub btnPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPreview.Click
         Dim PreviewDlg As New PrintPreviewDialog
+        Dim Controller As System.Drawing.Printing.PrintController = Pdoc.PrintController
         Pdoc.DefaultPageSettings.Landscape = rbLandscape.Checked
         PreviewDlg.Document = Pdoc
         PreviewDlg.WindowState = FormWindowState.Maximized
         PreviewDlg.ShowDialog()
+        ' Mono's preview leaves its own controller on the document; Print after a preview goes to the printer again.
+        Pdoc.PrintController = Controller
     End Sub
 
     Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
@@ -65,7 +68,7 @@ Public Class printopts
     Private Sub Pdoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles Pdoc.PrintPage
         Dim TxtFont As New Font("Arial", 8)
         Dim HdFont As New Font("Arial", 8, FontStyle.Bold)
-        Dim Fmt As New StringFormat(StringFormatFlags.NoWrap)
+        Dim Fmt As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.NoClip)
         Dim LineH As Single = TxtFont.GetHeight(e.Graphics) + 4
         Dim y As Single = e.MarginBounds.Top
         Dim x, ScaleW, TotW As Single
