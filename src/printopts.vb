@@ -68,9 +68,13 @@ Public Class printopts
     Private Sub Pdoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles Pdoc.PrintPage
         Dim TxtFont As New Font("Arial", 8)
         Dim HdFont As New Font("Arial", 8, FontStyle.Bold)
-        Dim Fmt As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.NoClip)
+        Dim Fmt As New StringFormat(StringFormatFlags.NoWrap)
+        Dim K As Single = 1
+        ' Mono draws text on the printer page at 100/72 of its place in the default unit; in points it lands where asked.
+        If Not Pdoc.PrintController.IsPreview Then e.Graphics.PageUnit = GraphicsUnit.Point : K = 0.72F
+        Dim Bounds As New RectangleF(e.MarginBounds.Left * K, e.MarginBounds.Top * K, e.MarginBounds.Width * K, e.MarginBounds.Height * K)
         Dim LineH As Single = TxtFont.GetHeight(e.Graphics) + 4
-        Dim y As Single = e.MarginBounds.Top
+        Dim y As Single = Bounds.Top
         Dim x, ScaleW, TotW As Single
         Dim HdrStr As String
 
@@ -78,24 +82,24 @@ Public Class printopts
         PageNo = PageNo + 1
         HdrStr = System.Text.RegularExpressions.Regex.Replace(pi.Header & "", "/f[nz]""[^""]*""|/f[biuk]\d|/[lcn]", "")
         HdrStr = HdrStr.Replace("/r", "     ").Replace("/p", "Page " & PageNo)
-        e.Graphics.DrawString(HdrStr, HdFont, Brushes.Black, e.MarginBounds.Left, y)
+        e.Graphics.DrawString(HdrStr, HdFont, Brushes.Black, Bounds.Left, y)
         y = y + LineH * 2
 
         With PrintGrid.Sheets(0)
             For Each c As Integer In PrintCols
                 TotW = TotW + .Columns(c).Width
             Next
-            ScaleW = IIf(TotW > e.MarginBounds.Width, e.MarginBounds.Width / TotW, 1)
-            x = e.MarginBounds.Left
+            ScaleW = IIf(TotW * K > Bounds.Width, Bounds.Width / TotW, K)
+            x = Bounds.Left
             For Each c As Integer In PrintCols
                 e.Graphics.DrawString(.ColumnHeader.Cells(0, c).Text, HdFont, Brushes.Black, New RectangleF(x, y, .Columns(c).Width * ScaleW, LineH), Fmt)
                 x = x + .Columns(c).Width * ScaleW
             Next
             y = y + LineH
-            e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, y, x, y)
+            e.Graphics.DrawLine(Pens.Black, Bounds.Left, y, x, y)
             y = y + 2
-            While NextRow < PrintRows.Count And y + LineH <= e.MarginBounds.Bottom
-                x = e.MarginBounds.Left
+            While NextRow < PrintRows.Count And y + LineH <= Bounds.Bottom
+                x = Bounds.Left
                 For Each c As Integer In PrintCols
                     e.Graphics.DrawString(.Cells(PrintRows(NextRow), c).Text, TxtFont, Brushes.Black, New RectangleF(x, y, .Columns(c).Width * ScaleW, LineH), Fmt)
                     x = x + .Columns(c).Width * ScaleW

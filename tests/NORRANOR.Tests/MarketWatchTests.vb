@@ -1,5 +1,5 @@
-' Market watch: a watch's configuration saved and reopened through MarketWatchSettings, and the bound rows
-' following MWArr.
+' Market watch: a watch's configuration saved and reopened through MarketWatchSettings, the bound rows
+' following MWArr, and the watch printed through printopts.
 <Collection("Program")>
 Public Class MarketWatchTests
 
@@ -88,6 +88,55 @@ Public Class MarketWatchTests
                 Assert.Equal(Closes(.GetText(i, .Columns("UnderlyingCode").Index)), CDec(.GetText(i, .Columns("UnderlyingValue").Index)))
             Next
         End With
+        MW.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Print Market Watch of the default watch, Landscape, to the printer (PDF): every column title lies inside the
+    ''' page, in the grid's order, and the first row's cells start where their titles do.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintMarketWatchPutsEveryColumnOnThePageWithItsCellsUnderIt()
+        Dim MW As frmMarketwatch = OpenDefaultWatch()
+        Dim Printed As New IO.DirectoryInfo(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"))
+        Dim Started As Date = Now, Clicked As Boolean
+        Dim Watcher As New Timer With {.Interval = 300}
+        ' The options window prints Landscape; the print dialog is then accepted as it stands.
+        AddHandler Watcher.Tick, Sub()
+                                     Dim Options As printopts = Global.NORRANOR.My.MyProject.Forms.printopts
+                                     Dim OK As Button = Application.OpenForms.Cast(Of Form)().Where(Function(F) F.Modal AndAlso Not TypeOf F Is printopts).SelectMany(Function(F) F.Controls.OfType(Of Button)()).FirstOrDefault(Function(B) B.Text = "OK")
+                                     If OK IsNot Nothing Then
+                                         OK.PerformClick()
+                                     ElseIf Not Clicked AndAlso Options.Visible Then
+                                         Clicked = True
+                                         Options.rbLandscape.Checked = True
+                                         Options.BeginInvoke(New Action(AddressOf Options.btnPrint.PerformClick))
+                                     End If
+                                 End Sub
+        Watcher.Start()
+        MW.PrintToolStripMenuItem.PerformClick()
+        Watcher.Stop()
+        Dim Pdf As IO.FileInfo = Nothing
+        Assert.True(ProgramFixture.Pump(15000, Function()
+                                                   Printed.Refresh()
+                                                   Pdf = If(Printed.Exists, Printed.GetFiles().FirstOrDefault(Function(F) F.LastWriteTime >= Started.AddSeconds(-1)), Nothing)
+                                                   Return Pdf IsNot Nothing AndAlso Pdf.Length > 0
+                                               End Function))
+        ProgramFixture.Pump(1000)
+        Dim Reader As Process = Process.Start(New ProcessStartInfo("pdftotext", "-bbox """ & Pdf.FullName & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim Page As String = Reader.StandardOutput.ReadToEnd()
+        Dim PageWidth As Double = Val(Text.RegularExpressions.Regex.Match(Page, "<page width=""([\d.]+)""").Groups(1).Value)
+        Dim Words = Text.RegularExpressions.Regex.Matches(Page, "<word xMin=""([\d.]+)"" yMin=""([\d.]+)"" xMax=""([\d.]+)""[^>]*>([^<]*)</word>").Cast(Of Text.RegularExpressions.Match)() _
+                    .Select(Function(W) New With {.X = Val(W.Groups(1).Value), .Y = Math.Round(Val(W.Groups(2).Value)), .Right = Val(W.Groups(3).Value), .Word = W.Groups(4).Value}).ToList()
+        ' The page's lines left to right: the header, the column titles, then the rows.
+        Dim Lines = Words.GroupBy(Function(W) W.Y).OrderBy(Function(L) L.Key).Select(Function(L) String.Concat(L.OrderBy(Function(W) W.X).Select(Function(W) W.Word))).ToList()
+        Dim InOrder = Function(Texts As IEnumerable(Of String), Chars As Integer) String.Join(".*", Texts.Where(Function(T) T <> "").Select(Function(T) Text.RegularExpressions.Regex.Escape(Strings.Left(T.Replace(" ", ""), Chars))))
+        With MW.MainGrid.Sheets(0)
+            Dim Shown = Enumerable.Range(0, .Columns.Count).Where(Function(c) .Columns(c).Visible).ToList()
+            Assert.Matches(InOrder(Shown.Select(Function(c) .ColumnHeader.Cells(0, c).Text), 2), Lines.ElementAtOrDefault(1) & "")
+            Assert.Matches(InOrder(Shown.Select(Function(c) .Cells(0, c).Text), 1), Lines.ElementAtOrDefault(2) & "")
+        End With
+        Assert.All(Words, Sub(W) Assert.True(W.Right <= PageWidth, W.Word))
         MW.Close()
     End Sub
 
