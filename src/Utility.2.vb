@@ -650,10 +650,10 @@ Partial Module Utility
     ''' that asset, in the row's price units (x PriceDenom), as FillGrid reads it.
     ''' </summary>
     Public Function UpdateAssetCloseInMWArr() As Boolean
+        Dim ULIdx As Integer
         For i As Integer = 1 To Init.MWArr.GetLength(0) - 1
-            For Each UL As Init.tUnderlying In Init.UnderlyingArr
-                If UL.ULId = Init.MWArr(i).AssetId Then Init.MWArr(i).AssetValue = UL.ClosePrice * Init.SeriesArr(i).PriceDenom
-            Next
+            ULIdx = GetUnderlyingIdxFromUnderlyingId(Init.MWArr(i).AssetId)
+            If ULIdx >= 0 Then Init.MWArr(i).AssetValue = Init.UnderlyingArr(ULIdx).ClosePrice * Init.SeriesArr(i).PriceDenom
         Next
         Return True
     End Function

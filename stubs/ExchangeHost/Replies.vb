@@ -99,8 +99,8 @@ Module Replies
             Case 3054, 3061, 3071
                 ' Member's trades 3554, group trades 3561 (only the traders of the asker's group), clientwise
                 ' position 3571: each side of a trade that is the member's, 4 rows of 106 bytes.
-                Dim groups = Data.Elements("Group").Where(Function(g) S(g, "Trader") = c.Trader).Select(Function(g) S(g, "Id"))
-                Dim group = Data.Elements("Group").Where(Function(g) groups.Contains(S(g, "Id"))).Select(Function(g) S(g, "Trader"))
+                Dim groups = Data.Elements("Group").Where(Function(g) S(g, "Trader") = c.Trader).Select(Function(g) S(g, "Id")).ToList()
+                Dim group = Data.Elements("Group").Where(Function(g) groups.Contains(S(g, "Id"))).Select(Function(g) S(g, "Trader")).ToList()
                 Dim list = Trades.SelectMany(Function(t) {New With {t, .Own = t.Buy}, New With {t, .Own = t.Sell}}).Where(Function(x) x.Own.Member = c.Member AndAlso (id <> 3061 OrElse group.Contains(x.Own.Trader)))
                 Return Pack(rep, list, 4, 106,
                     Sub(b, p, x)
