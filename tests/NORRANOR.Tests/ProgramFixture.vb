@@ -3,7 +3,7 @@
 Public Class ProgramFixture
     Implements IDisposable
 
-    Private Exchange As Process
+    Private Shared Exchange As Process
 
     Public Sub New()
         UseProgramCulture()
@@ -61,6 +61,12 @@ Public Class ProgramFixture
         Pump(500)
         Return Init.LogOnStatus = Init.eLogOnStatus.LOGGED_ON AndAlso Init.DownloadFlag
     End Function
+
+    ''' <summary>Has the exchange stand-in broadcast a new session, and waits until the program has taken it.</summary>
+    Public Shared Sub SetSession(ByVal Session As Integer)
+        Exchange.StandardInput.WriteLine("session " & Session)
+        Assert.True(Pump(5000, Function() Init.CurrSess = Session))
+    End Sub
 
     Public Shared Sub EnsureLoggedOff()
         If Init.LogOnStatus <> Init.eLogOnStatus.LOGGED_ON Then Exit Sub

@@ -104,7 +104,7 @@ Public Class ReportWindowTests
         Dim Session As Integer = Init.CurrSess, TraderId As String = Init.Def_Trade_Id
         Dim Failure As Exception = Nothing
         Dim Catcher As Threading.ThreadExceptionEventHandler = Sub(s, e) Failure = e.Exception
-        Init.CurrSess = 2
+        ProgramFixture.SetSession(2)
         Init.Def_Trade_Id = Init.Def_Trad_Mem_Id
         AddHandler Application.ThreadException, Catcher
         Try
@@ -135,7 +135,7 @@ Public Class ReportWindowTests
             Next
         Finally
             RemoveHandler Application.ThreadException, Catcher
-            Init.CurrSess = Session
+            ProgramFixture.SetSession(Session)
             Init.Def_Trade_Id = TraderId
         End Try
     End Sub
