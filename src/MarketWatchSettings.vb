@@ -238,123 +238,131 @@ Partial Module Utility
 
             If System.IO.File.Exists(FileNameStr) Then
                 xmlText = XmlReader.Create(FileNameStr, s)
-                Dim tmpMW As MWClass = Nothing
-                ' The list is cleared only after the reader opens, so an open failure leaves the
-                ' old contents in place.
-                MWDet.Clear()
-                While xmlText.Read()
-                    ' End tags carry no data and would otherwise fall through to the name match
-                    ' below.
-                    If xmlText.NodeType = XmlNodeType.EndElement Then
-                        Continue While
-                    End If
-                    ' Any element whose local name begins with "MW" starts a new layout, whatever
-                    ' its depth or the rest of its name. Field elements that come before the first
-                    ' such element are skipped because tmpMW is still Nothing.
-                    If xmlText.NodeType = XmlNodeType.Element And Left(xmlText.LocalName, 2) = "MW" Then
-                        tmpMW = New MWClass
-                        MWDet.Add(tmpMW)
-                    End If
-                    If tmpMW IsNot Nothing Then
-                        ' Element names are matched exactly and with case, so "Font" in the file
-                        ' would not be read. Unknown elements are skipped, and a field that
-                        ' appears twice keeps its last value.
-                        Select Case xmlText.LocalName
-                            Case "Name"
-                                ' ReadElementString consumes the element through its end tag, so
-                                ' the reader is already on the node after it when the loop calls
-                                ' Read again.
-                                tmpMW.Name = xmlText.ReadElementString
-                            Case "FROZENCOLS"
-                                tmpMW.FROZENCOLS = xmlText.ReadElementString
-                            Case "ZOOMLEVEL"
-                                tmpMW.ZOOMLEVEL = xmlText.ReadElementString
-                            Case "HEAD_ROW_FG_BG"
-                                tmpMW.HEAD_ROW_FG_BG = xmlText.ReadElementString
-                            Case "NOR_ROW_FG_BG_ODD"
-                                tmpMW.NOR_ROW_FG_BG_ODD = xmlText.ReadElementString
-                            Case "NOR_ROW_FG_BG_EVEN"
-                                tmpMW.NOR_ROW_FG_BG_EVEN = xmlText.ReadElementString
-                            Case "SEL_ROW_FG_BG"
-                                tmpMW.SEL_ROW_FG_BG = xmlText.ReadElementString
-                            Case "FONT"
-                                tmpMW.FONT = xmlText.ReadElementString
-                            Case "IS_DEFAULT"
-                                tmpMW.IS_DEFAULT = xmlText.ReadElementString
-                            Case "BLANK_LINE_PRODUCT"
-                                tmpMW.BLANK_LINE_PRODUCT = xmlText.ReadElementString
-                            Case "SEL_SERIES"
-                                tmpMW.SEL_SERIES = xmlText.ReadElementString
-                            Case "SEL_COLUMNS"
-                                tmpMW.SEL_COLUMNS = xmlText.ReadElementString
-                            Case "TokenNo"
-                                tmpMW.TokenNo = xmlText.ReadElementString
-                            Case "ContractCode"
-                                tmpMW.ContractCode = xmlText.ReadElementString
-                            Case "SettlementType"
-                                tmpMW.SettlementType = xmlText.ReadElementString
-                            Case "Quota"
-                                tmpMW.Quota = xmlText.ReadElementString
-                            Case "DealType"
-                                tmpMW.DealType = xmlText.ReadElementString
-                            Case "DeliveryCenter"
-                                tmpMW.DeliveryCenter = xmlText.ReadElementString
-                            Case "BuyPrice"
-                                tmpMW.BuyPrice = xmlText.ReadElementString
-                            Case "BuyQty"
-                                tmpMW.BuyQty = xmlText.ReadElementString
-                            Case "SellPrice"
-                                tmpMW.SellPrice = xmlText.ReadElementString
-                            Case "SellQty"
-                                tmpMW.SellQty = xmlText.ReadElementString
-                            Case "LastTrdPrice"
-                                tmpMW.LastTrdPrice = xmlText.ReadElementString
-                            Case "ClosePrice"
-                                tmpMW.ClosePrice = xmlText.ReadElementString
-                            Case "DeviationPerc"
-                                tmpMW.DeviationPerc = xmlText.ReadElementString
-                            Case "VolTraded"
-                                tmpMW.VolTraded = xmlText.ReadElementString
-                            Case "ValTraded"
-                                tmpMW.ValTraded = xmlText.ReadElementString
-                            Case "AvgTrdPrice"
-                                tmpMW.AvgTrdPrice = xmlText.ReadElementString
-                            Case "HighPrice"
-                                tmpMW.HighPrice = xmlText.ReadElementString
-                            Case "LowPrice"
-                                tmpMW.LowPrice = xmlText.ReadElementString
-                            Case "ProductCode"
-                                tmpMW.ProductCode = xmlText.ReadElementString
-                            Case "ISIN"
-                                tmpMW.ISIN = xmlText.ReadElementString
-                            Case "UnderlyingCode"
-                                tmpMW.UnderlyingCode = xmlText.ReadElementString
-                            Case "UnderlyingValue"
-                                tmpMW.UnderlyingValue = xmlText.ReadElementString
-                            Case "ContractName"
-                                tmpMW.ContractName = xmlText.ReadElementString
-                            Case "PQF"
-                                tmpMW.PQF = xmlText.ReadElementString
-                            Case "TradingUnit"
-                                tmpMW.TradingUnit = xmlText.ReadElementString
-                            Case "LotSize"
-                                tmpMW.LotSize = xmlText.ReadElementString
-                            Case "Multiplier"
-                                tmpMW.Multiplier = xmlText.ReadElementString
-                            Case "ContractId"
-                                tmpMW.ContractId = xmlText.ReadElementString
-                            Case "SortStr1"
-                                tmpMW.SortStr1 = xmlText.ReadElementString
-                            Case "SortStr2"
-                                tmpMW.SortStr2 = xmlText.ReadElementString
-                            Case "SortStr3"
-                                tmpMW.SortStr3 = xmlText.ReadElementString
-                            Case "SortStr4"
-                                tmpMW.SortStr4 = xmlText.ReadElementString
-                        End Select
-                    End If
-                End While
-                xmlText.Close()
+                Try
+                    Dim tmpMW As MWClass = Nothing
+                    Dim IsOnNextNode As Boolean = False
+                    ' The list is cleared only after the reader opens, so an open failure leaves the
+                    ' old contents in place.
+                    MWDet.Clear()
+                    While IsOnNextNode OrElse xmlText.Read()
+                        IsOnNextNode = False
+                        ' End tags carry no data and would otherwise fall through to the name match
+                        ' below.
+                        If xmlText.NodeType = XmlNodeType.EndElement Then
+                            Continue While
+                        End If
+                        ' Any element whose local name begins with "MW" starts a new layout, whatever
+                        ' its depth or the rest of its name. Field elements that come before the first
+                        ' such element are skipped because tmpMW is still Nothing.
+                        If xmlText.NodeType = XmlNodeType.Element And Left(xmlText.LocalName, 2) = "MW" Then
+                            tmpMW = New MWClass
+                            MWDet.Add(tmpMW)
+                        End If
+                        If tmpMW IsNot Nothing Then
+                            ' Element names are matched exactly and with case, so "Font" in the file
+                            ' would not be read. Unknown elements are skipped, and a field that
+                            ' appears twice keeps its last value.
+                            IsOnNextNode = True
+                            Select Case xmlText.LocalName
+                                Case "Name"
+                                    ' ReadElementString consumes the element through its end tag, so
+                                    ' the reader is already on the node after it and the loop handles
+                                    ' that node without calling Read again.
+                                    tmpMW.Name = xmlText.ReadElementString
+                                Case "FROZENCOLS"
+                                    tmpMW.FROZENCOLS = xmlText.ReadElementString
+                                Case "ZOOMLEVEL"
+                                    tmpMW.ZOOMLEVEL = xmlText.ReadElementString
+                                Case "HEAD_ROW_FG_BG"
+                                    tmpMW.HEAD_ROW_FG_BG = xmlText.ReadElementString
+                                Case "NOR_ROW_FG_BG_ODD"
+                                    tmpMW.NOR_ROW_FG_BG_ODD = xmlText.ReadElementString
+                                Case "NOR_ROW_FG_BG_EVEN"
+                                    tmpMW.NOR_ROW_FG_BG_EVEN = xmlText.ReadElementString
+                                Case "SEL_ROW_FG_BG"
+                                    tmpMW.SEL_ROW_FG_BG = xmlText.ReadElementString
+                                Case "FONT"
+                                    tmpMW.FONT = xmlText.ReadElementString
+                                Case "IS_DEFAULT"
+                                    tmpMW.IS_DEFAULT = xmlText.ReadElementString
+                                Case "BLANK_LINE_PRODUCT"
+                                    tmpMW.BLANK_LINE_PRODUCT = xmlText.ReadElementString
+                                Case "SEL_SERIES"
+                                    tmpMW.SEL_SERIES = xmlText.ReadElementString
+                                Case "SEL_COLUMNS"
+                                    tmpMW.SEL_COLUMNS = xmlText.ReadElementString
+                                Case "TokenNo"
+                                    tmpMW.TokenNo = xmlText.ReadElementString
+                                Case "ContractCode"
+                                    tmpMW.ContractCode = xmlText.ReadElementString
+                                Case "SettlementType"
+                                    tmpMW.SettlementType = xmlText.ReadElementString
+                                Case "Quota"
+                                    tmpMW.Quota = xmlText.ReadElementString
+                                Case "DealType"
+                                    tmpMW.DealType = xmlText.ReadElementString
+                                Case "DeliveryCenter"
+                                    tmpMW.DeliveryCenter = xmlText.ReadElementString
+                                Case "BuyPrice"
+                                    tmpMW.BuyPrice = xmlText.ReadElementString
+                                Case "BuyQty"
+                                    tmpMW.BuyQty = xmlText.ReadElementString
+                                Case "SellPrice"
+                                    tmpMW.SellPrice = xmlText.ReadElementString
+                                Case "SellQty"
+                                    tmpMW.SellQty = xmlText.ReadElementString
+                                Case "LastTrdPrice"
+                                    tmpMW.LastTrdPrice = xmlText.ReadElementString
+                                Case "ClosePrice"
+                                    tmpMW.ClosePrice = xmlText.ReadElementString
+                                Case "DeviationPerc"
+                                    tmpMW.DeviationPerc = xmlText.ReadElementString
+                                Case "VolTraded"
+                                    tmpMW.VolTraded = xmlText.ReadElementString
+                                Case "ValTraded"
+                                    tmpMW.ValTraded = xmlText.ReadElementString
+                                Case "AvgTrdPrice"
+                                    tmpMW.AvgTrdPrice = xmlText.ReadElementString
+                                Case "HighPrice"
+                                    tmpMW.HighPrice = xmlText.ReadElementString
+                                Case "LowPrice"
+                                    tmpMW.LowPrice = xmlText.ReadElementString
+                                Case "ProductCode"
+                                    tmpMW.ProductCode = xmlText.ReadElementString
+                                Case "ISIN"
+                                    tmpMW.ISIN = xmlText.ReadElementString
+                                Case "UnderlyingCode"
+                                    tmpMW.UnderlyingCode = xmlText.ReadElementString
+                                Case "UnderlyingValue"
+                                    tmpMW.UnderlyingValue = xmlText.ReadElementString
+                                Case "ContractName"
+                                    tmpMW.ContractName = xmlText.ReadElementString
+                                Case "PQF"
+                                    tmpMW.PQF = xmlText.ReadElementString
+                                Case "TradingUnit"
+                                    tmpMW.TradingUnit = xmlText.ReadElementString
+                                Case "LotSize"
+                                    tmpMW.LotSize = xmlText.ReadElementString
+                                Case "Multiplier"
+                                    tmpMW.Multiplier = xmlText.ReadElementString
+                                Case "ContractId"
+                                    tmpMW.ContractId = xmlText.ReadElementString
+                                Case "SortStr1"
+                                    tmpMW.SortStr1 = xmlText.ReadElementString
+                                Case "SortStr2"
+                                    tmpMW.SortStr2 = xmlText.ReadElementString
+                                Case "SortStr3"
+                                    tmpMW.SortStr3 = xmlText.ReadElementString
+                                Case "SortStr4"
+                                    tmpMW.SortStr4 = xmlText.ReadElementString
+                                Case Else
+                                    IsOnNextNode = False
+                            End Select
+                        End If
+                    End While
+                Finally
+                    xmlText.Close()
+                End Try
             End If
             Return True
         End Function

@@ -260,48 +260,55 @@ Partial Module Utility
             If File.Exists(FNameStr) Then
                 Dim reader As XmlReader
                 reader = XmlReader.Create(FNameStr, settings)
-                Dim tmpWind As Def_Setting = Nothing
-                ' The three reads step over the XML declaration and the newline after it, landing
-                ' on the Default_Set root as WriteSettings lays the file out. With any other
-                ' layout GetAttribute returns Nothing, and ToString then throws before DefDet is
-                ' touched.
-                reader.Read()
-                reader.Read()
-                reader.Read()
-                tmpEnvType = reader.GetAttribute("Environment").ToString()
-                ' The list is cleared only after the root is read. When the file is missing,
-                ' DefDet keeps its old contents.
-                DefDet.Clear()
-                While (reader.Read())
-                    If reader.NodeType <> XmlNodeType.EndElement Then
-                        ' Each Def_Set0, Def_Set1 and later record starts a new entry. The root
-                        ' does not match because its first seven letters are "Default".
-                        If reader.NodeType = XmlNodeType.Element And Left(reader.LocalName, 7) = "Def_Set" Then
-                            tmpWind = New Def_Setting
-                            DefDet.Add(tmpWind)
+                Try
+                    Dim tmpWind As Def_Setting = Nothing
+                    ' The three reads step over the XML declaration and the newline after it, landing
+                    ' on the Default_Set root as WriteSettings lays the file out. With any other
+                    ' layout GetAttribute returns Nothing, and ToString then throws before DefDet is
+                    ' touched.
+                    reader.Read()
+                    reader.Read()
+                    reader.Read()
+                    tmpEnvType = reader.GetAttribute("Environment").ToString()
+                    ' The list is cleared only after the root is read. When the file is missing,
+                    ' DefDet keeps its old contents.
+                    DefDet.Clear()
+                    Dim IsOnNextNode As Boolean = False
+                    While IsOnNextNode OrElse reader.Read()
+                        IsOnNextNode = False
+                        If reader.NodeType <> XmlNodeType.EndElement Then
+                            ' Each Def_Set0, Def_Set1 and later record starts a new entry. The root
+                            ' does not match because its first seven letters are "Default".
+                            If reader.NodeType = XmlNodeType.Element And Left(reader.LocalName, 7) = "Def_Set" Then
+                                tmpWind = New Def_Setting
+                                DefDet.Add(tmpWind)
+                            End If
+                            ' Fields found before the first record element are ignored.
+                            If Not IsNothing(tmpWind) Then
+                                ' ReadElementString leaves the reader on the node after the end tag,
+                                ' and the loop takes that node next without another Read, so the
+                                ' fields need no whitespace between them.
+                                IsOnNextNode = True
+                                Select Case reader.LocalName
+                                    Case "ParameterTag"
+                                        tmpWind.ParameterTag = reader.ReadElementString
+                                    Case "Category"
+                                        tmpWind.Category = reader.ReadElementString
+                                    Case "Parameter_Name"
+                                        tmpWind.Parameter_Name = reader.ReadElementString
+                                    Case "DefVal_ProdServer"
+                                        tmpWind.DefVal_ProdServer = reader.ReadElementString
+                                    Case "DefVal_TestServer"
+                                        tmpWind.DefVal_TestServer = reader.ReadElementString
+                                    Case Else
+                                        IsOnNextNode = False
+                                End Select
+                            End If
                         End If
-                        ' Fields found before the first record element are ignored.
-                        If Not IsNothing(tmpWind) Then
-                            ' ReadElementString leaves the reader on the node after the end tag,
-                            ' and the loop's Read then steps past that node. This relies on the
-                            ' whitespace between elements that the indented writer produces;
-                            ' without it, every other field would be skipped.
-                            Select Case reader.LocalName
-                                Case "ParameterTag"
-                                    tmpWind.ParameterTag = reader.ReadElementString
-                                Case "Category"
-                                    tmpWind.Category = reader.ReadElementString
-                                Case "Parameter_Name"
-                                    tmpWind.Parameter_Name = reader.ReadElementString
-                                Case "DefVal_ProdServer"
-                                    tmpWind.DefVal_ProdServer = reader.ReadElementString
-                                Case "DefVal_TestServer"
-                                    tmpWind.DefVal_TestServer = reader.ReadElementString
-                            End Select
-                        End If
-                    End If
-                End While
-                reader.Close()
+                    End While
+                Finally
+                    reader.Close()
+                End Try
             End If
             ReadSettings = True
         End Function
@@ -448,51 +455,59 @@ Partial Module Utility
             If File.Exists(FNameStr) Then
                 Dim reader As XmlReader
                 reader = XmlReader.Create(FNameStr, settings)
-                Dim tmpWind As AlertGrid_Settings = Nothing
-                ' Unlike DefaultSettings, this reader has no root attribute to read, so it starts
-                ' scanning from the first node.
-                DefDet.Clear()
-                While (reader.Read())
-                    If reader.NodeType <> XmlNodeType.EndElement Then
-                        ' Alt_Grd0, Alt_Grd1 and later records start new entries. The root
-                        ' Alert_Grd does not match, since its first seven letters are "Alert_G".
-                        If reader.NodeType = XmlNodeType.Element And Left(reader.LocalName, 7) = "Alt_Grd" Then
-                            tmpWind = New AlertGrid_Settings
-                            DefDet.Add(tmpWind)
+                Try
+                    Dim tmpWind As AlertGrid_Settings = Nothing
+                    ' Unlike DefaultSettings, this reader has no root attribute to read, so it starts
+                    ' scanning from the first node.
+                    DefDet.Clear()
+                    Dim IsOnNextNode As Boolean = False
+                    While IsOnNextNode OrElse reader.Read()
+                        IsOnNextNode = False
+                        If reader.NodeType <> XmlNodeType.EndElement Then
+                            ' Alt_Grd0, Alt_Grd1 and later records start new entries. The root
+                            ' Alert_Grd does not match, since its first seven letters are "Alert_G".
+                            If reader.NodeType = XmlNodeType.Element And Left(reader.LocalName, 7) = "Alt_Grd" Then
+                                tmpWind = New AlertGrid_Settings
+                                DefDet.Add(tmpWind)
+                            End If
+                            If Not IsNothing(tmpWind) Then
+                                ' As in DefaultSettings, the node after a field is taken without
+                                ' another Read.
+                                IsOnNextNode = True
+                                Select Case reader.LocalName
+                                    Case "ProductName"
+                                        tmpWind.ProductName = reader.ReadElementString
+                                    Case "DefAlertTicker"
+                                        tmpWind.DefAlertTicker = reader.ReadElementString
+                                    Case "ChkLTPL"
+                                        tmpWind.ChkLTPL = reader.ReadElementString
+                                    Case "LTPL"
+                                        tmpWind.LTPL = reader.ReadElementString
+                                    Case "ChkLTPM"
+                                        tmpWind.ChkLTPM = reader.ReadElementString
+                                    Case "LTPM"
+                                        tmpWind.LTPM = reader.ReadElementString
+                                    Case "ChkQtyM"
+                                        tmpWind.ChkQtyM = reader.ReadElementString
+                                    Case "QtyM"
+                                        tmpWind.QtyM = reader.ReadElementString
+                                    Case "ChkValM"
+                                        tmpWind.ChkValM = reader.ReadElementString
+                                    Case "ValM"
+                                        tmpWind.ValM = reader.ReadElementString
+                                    Case "ChkPriceM"
+                                        tmpWind.ChkPriceM = reader.ReadElementString
+                                    Case "PriceM"
+                                        tmpWind.PriceM = reader.ReadElementString
+                                    Case Else
+                                        IsOnNextNode = False
+                                End Select
+                            End If
                         End If
-                        If Not IsNothing(tmpWind) Then
-                            ' As in DefaultSettings, ReadElementString followed by Read depends on
-                            ' the whitespace between elements.
-                            Select Case reader.LocalName
-                                Case "ProductName"
-                                    tmpWind.ProductName = reader.ReadElementString
-                                Case "DefAlertTicker"
-                                    tmpWind.DefAlertTicker = reader.ReadElementString
-                                Case "ChkLTPL"
-                                    tmpWind.ChkLTPL = reader.ReadElementString
-                                Case "LTPL"
-                                    tmpWind.LTPL = reader.ReadElementString
-                                Case "ChkLTPM"
-                                    tmpWind.ChkLTPM = reader.ReadElementString
-                                Case "LTPM"
-                                    tmpWind.LTPM = reader.ReadElementString
-                                Case "ChkQtyM"
-                                    tmpWind.ChkQtyM = reader.ReadElementString
-                                Case "QtyM"
-                                    tmpWind.QtyM = reader.ReadElementString
-                                Case "ChkValM"
-                                    tmpWind.ChkValM = reader.ReadElementString
-                                Case "ValM"
-                                    tmpWind.ValM = reader.ReadElementString
-                                Case "ChkPriceM"
-                                    tmpWind.ChkPriceM = reader.ReadElementString
-                                Case "PriceM"
-                                    tmpWind.PriceM = reader.ReadElementString
-                            End Select
-                        End If
-                    End If
-                End While
-                reader.Close()
+                    End While
+                Finally
+                    reader.Close()
+                End Try
             End If
             ReadSettings = True
         End Function
@@ -635,48 +650,56 @@ Partial Module Utility
             If File.Exists(FileNameStr) Then
                 Dim reader As XmlReader
                 reader = XmlReader.Create(FileNameStr, settings)
-                Dim tmpWind As AlertMainClass = Nothing
-                AltDet.Clear()
-                While (reader.Read())
-                    If reader.NodeType <> XmlNodeType.EndElement Then
-                        ' New entries begin only at elements whose name starts with "Ale". The Al0
-                        ' and Al1 record elements begin with "Al0" and "Al1", so they do not
-                        ' match.
-                        If reader.NodeType = XmlNodeType.Element And Left(reader.LocalName, 3) = "Ale" Then
-                            tmpWind = New AlertMainClass
-                            AltDet.Add(tmpWind)
+                Try
+                    Dim tmpWind As AlertMainClass = Nothing
+                    AltDet.Clear()
+                    Dim IsOnNextNode As Boolean = False
+                    While IsOnNextNode OrElse reader.Read()
+                        IsOnNextNode = False
+                        If reader.NodeType <> XmlNodeType.EndElement Then
+                            ' New entries begin only at elements whose name starts with "Ale". The Al0
+                            ' and Al1 record elements begin with "Al0" and "Al1", so they do not
+                            ' match.
+                            If reader.NodeType = XmlNodeType.Element And Left(reader.LocalName, 3) = "Ale" Then
+                                tmpWind = New AlertMainClass
+                                AltDet.Add(tmpWind)
+                            End If
+                            If Not IsNothing(tmpWind) Then
+                                ' As in the other readers, the node after a field is taken without
+                                ' another Read.
+                                IsOnNextNode = True
+                                Select Case reader.LocalName
+                                    Case "Confirmation"
+                                        tmpWind.Confirmation = reader.ReadElementString
+                                    Case "DefaultValue"
+                                        tmpWind.DefaultValue = reader.ReadElementString
+                                    Case "OrderSubmitKey"
+                                        tmpWind.OrderSubmitKey = reader.ReadElementString
+                                    Case "Quantity"
+                                        tmpWind.Quantity = reader.ReadElementString
+                                    Case "FlatFileDelimiters"
+                                        tmpWind.FlatFileDelimiters = reader.ReadElementString
+                                    Case "TrendRelatedTo"
+                                        tmpWind.TrendRelatedTo = reader.ReadElementString
+                                    Case "BuyColor"
+                                        tmpWind.BuyColor = reader.ReadElementString
+                                    Case "CurrencyFormat"
+                                        tmpWind.CurrencyFormat = reader.ReadElementString
+                                    Case "AltSetFlag"
+                                        tmpWind.AltSetFlag = reader.ReadElementString
+                                    Case "FailoverAction"
+                                        tmpWind.FailoverAction = reader.ReadElementString
+                                    Case "SpreadAttemptOnce"
+                                        tmpWind.SpreadAttemptOnce = reader.ReadElementString
+                                    Case Else
+                                        IsOnNextNode = False
+                                End Select
+                            End If
                         End If
-                        If Not IsNothing(tmpWind) Then
-                            ' As in the other readers, ReadElementString followed by Read depends
-                            ' on the whitespace between elements.
-                            Select Case reader.LocalName
-                                Case "Confirmation"
-                                    tmpWind.Confirmation = reader.ReadElementString
-                                Case "DefaultValue"
-                                    tmpWind.DefaultValue = reader.ReadElementString
-                                Case "OrderSubmitKey"
-                                    tmpWind.OrderSubmitKey = reader.ReadElementString
-                                Case "Quantity"
-                                    tmpWind.Quantity = reader.ReadElementString
-                                Case "FlatFileDelimiters"
-                                    tmpWind.FlatFileDelimiters = reader.ReadElementString
-                                Case "TrendRelatedTo"
-                                    tmpWind.TrendRelatedTo = reader.ReadElementString
-                                Case "BuyColor"
-                                    tmpWind.BuyColor = reader.ReadElementString
-                                Case "CurrencyFormat"
-                                    tmpWind.CurrencyFormat = reader.ReadElementString
-                                Case "AltSetFlag"
-                                    tmpWind.AltSetFlag = reader.ReadElementString
-                                Case "FailoverAction"
-                                    tmpWind.FailoverAction = reader.ReadElementString
-                                Case "SpreadAttemptOnce"
-                                    tmpWind.SpreadAttemptOnce = reader.ReadElementString
-                            End Select
-                        End If
-                    End If
-                End While
-                reader.Close()
+                    End While
+                Finally
+                    reader.Close()
+                End Try
             End If
             ReadSettings = True
         End Function
