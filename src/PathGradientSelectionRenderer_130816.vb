@@ -23,6 +23,8 @@ Public Class PathGradientSelectionRenderer_130816
             Dim clr() As Color = {Color.FromArgb(100, 0, 0, 255)}
             pgb.SurroundColors = clr
             g.FillRectangle(pgb, x, y, width, height)
+            pgb.Dispose()
+            gp.Dispose()
 
         End If
 
