@@ -500,7 +500,7 @@ Partial Public Class Start
     End Sub
 
     Private Sub ContentsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ContentsToolStripMenuItem.Click
-        Shell("hh.Exe " & PathStr & "\norraNor.chm", AppWinStyle.MaximizedFocus)
+        Shell("hh.Exe """ & PathStr & "\norraNor.chm""", AppWinStyle.MaximizedFocus)
     End Sub
 
     Private Sub FiredAlertsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FiredAlertsToolStripMenuItem.Click
