@@ -27,39 +27,42 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                ' In the pending layout, field 9 is the client code and field 0 the series id. Val
-                ' reads only the leading number, so " 12x" still matches series 12.
-                If tmpFld(9) = tmpClientCd And Val(tmpFld(0)) = tmpSeriesId Then
-                    ' A returned pending row is written as fields 0-3, the reason, then 8, 4, 10,
-                    ' 11, 5, 6, 7, 9 and 13, which is 14 fields. Reordering these changes what
-                    ' readers of DL_RET_ORD.dat see.
-                    OutputStr.Append(tmpFld(0).ToString + "|")
-                    OutputStr.Append(tmpFld(1).ToString + "|")
-                    OutputStr.Append(tmpFld(2).ToString + "|")
-                    OutputStr.Append(tmpFld(3).ToString + "|")
-                    OutputStr.Append("1|")
-                    OutputStr.Append(tmpFld(8).ToString + "|")
-                    OutputStr.Append(tmpFld(4).ToString + "|")
-                    OutputStr.Append(tmpFld(10).ToString + "|")
-                    OutputStr.Append(tmpFld(11).ToString + "|")
-                    OutputStr.Append(tmpFld(5).ToString + "|")
-                    OutputStr.Append(tmpFld(6).ToString + "|")
-                    OutputStr.Append(tmpFld(7).ToString + "|")
-                    OutputStr.Append(tmpFld(9).ToString + "|")
-                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
-                Else
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            ' Both streams must be closed before the copy. The reader holds the source open, and
-            ' the writer may still hold unflushed lines.
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    ' In the pending layout, field 9 is the client code and field 0 the series id. Val
+                    ' reads only the leading number, so " 12x" still matches series 12.
+                    If tmpFld(9) = tmpClientCd And Val(tmpFld(0)) = tmpSeriesId Then
+                        ' A returned pending row is written as fields 0-3, the reason, then 8, 4, 10,
+                        ' 11, 5, 6, 7, 9 and 13, which is 14 fields. Reordering these changes what
+                        ' readers of DL_RET_ORD.dat see.
+                        OutputStr.Append(tmpFld(0).ToString + "|")
+                        OutputStr.Append(tmpFld(1).ToString + "|")
+                        OutputStr.Append(tmpFld(2).ToString + "|")
+                        OutputStr.Append(tmpFld(3).ToString + "|")
+                        OutputStr.Append("1|")
+                        OutputStr.Append(tmpFld(8).ToString + "|")
+                        OutputStr.Append(tmpFld(4).ToString + "|")
+                        OutputStr.Append(tmpFld(10).ToString + "|")
+                        OutputStr.Append(tmpFld(11).ToString + "|")
+                        OutputStr.Append(tmpFld(5).ToString + "|")
+                        OutputStr.Append(tmpFld(6).ToString + "|")
+                        OutputStr.Append(tmpFld(7).ToString + "|")
+                        OutputStr.Append(tmpFld(9).ToString + "|")
+                        OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    Else
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                ' Both streams must be closed before the copy. The reader holds the source open, and
+                ' the writer may still hold unflushed lines.
+                rstream.Close()
+                wstream.Close()
+            End Try
             ' The kept lines replace the pending file only after the whole file has been read.
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             ' Returned rows are appended, never overwritten. When nothing matched, an empty string
@@ -73,36 +76,39 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                ' Stop-loss rows keep the client code in field 12, not field 9 as pending rows do.
-                If tmpFld(12) = tmpClientCd And Val(tmpFld(0)) = tmpSeriesId Then
-                    ' A returned stop-loss row is fields 0-4, the reason "1", then fields 5-13
-                    ' unchanged, which is 15 fields.
-                    OutputStr.Append(tmpFld(0).ToString + "|")
-                    OutputStr.Append(tmpFld(1).ToString + "|")
-                    OutputStr.Append(tmpFld(2).ToString + "|")
-                    OutputStr.Append(tmpFld(3).ToString + "|")
-                    OutputStr.Append(tmpFld(4).ToString + "|")
-                    OutputStr.Append("1|")
-                    OutputStr.Append(tmpFld(5).ToString + "|")
-                    OutputStr.Append(tmpFld(6).ToString + "|")
-                    OutputStr.Append(tmpFld(7).ToString + "|")
-                    OutputStr.Append(tmpFld(8).ToString + "|")
-                    OutputStr.Append(tmpFld(9).ToString + "|")
-                    OutputStr.Append(tmpFld(10).ToString + "|")
-                    OutputStr.Append(tmpFld(11).ToString + "|")
-                    OutputStr.Append(tmpFld(12).ToString + "|")
-                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
-                Else
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    ' Stop-loss rows keep the client code in field 12, not field 9 as pending rows do.
+                    If tmpFld(12) = tmpClientCd And Val(tmpFld(0)) = tmpSeriesId Then
+                        ' A returned stop-loss row is fields 0-4, the reason "1", then fields 5-13
+                        ' unchanged, which is 15 fields.
+                        OutputStr.Append(tmpFld(0).ToString + "|")
+                        OutputStr.Append(tmpFld(1).ToString + "|")
+                        OutputStr.Append(tmpFld(2).ToString + "|")
+                        OutputStr.Append(tmpFld(3).ToString + "|")
+                        OutputStr.Append(tmpFld(4).ToString + "|")
+                        OutputStr.Append("1|")
+                        OutputStr.Append(tmpFld(5).ToString + "|")
+                        OutputStr.Append(tmpFld(6).ToString + "|")
+                        OutputStr.Append(tmpFld(7).ToString + "|")
+                        OutputStr.Append(tmpFld(8).ToString + "|")
+                        OutputStr.Append(tmpFld(9).ToString + "|")
+                        OutputStr.Append(tmpFld(10).ToString + "|")
+                        OutputStr.Append(tmpFld(11).ToString + "|")
+                        OutputStr.Append(tmpFld(12).ToString + "|")
+                        OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    Else
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_SL_ORD.dat", OutputStr.ToString(), True)
         End If
@@ -126,35 +132,38 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                ' Each row's series id is mapped to its SeriesArr index. The underlying is read
-                ' from that entry, not from the file.
-                mIdx = GetSeriesIdxFromSeriesId(CInt(Val(tmpFld(0))))
-                If tmpFld(9) = tmpClientCd And SeriesArr(mIdx).AssetId = tmpUnderlyingId Then
-                    OutputStr.Append(tmpFld(0).ToString + "|")
-                    OutputStr.Append(tmpFld(1).ToString + "|")
-                    OutputStr.Append(tmpFld(2).ToString + "|")
-                    OutputStr.Append(tmpFld(3).ToString + "|")
-                    OutputStr.Append("1|")
-                    OutputStr.Append(tmpFld(8).ToString + "|")
-                    OutputStr.Append(tmpFld(4).ToString + "|")
-                    OutputStr.Append(tmpFld(10).ToString + "|")
-                    OutputStr.Append(tmpFld(11).ToString + "|")
-                    OutputStr.Append(tmpFld(5).ToString + "|")
-                    OutputStr.Append(tmpFld(6).ToString + "|")
-                    OutputStr.Append(tmpFld(7).ToString + "|")
-                    OutputStr.Append(tmpFld(9).ToString + "|")
-                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
-                Else
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    ' Each row's series id is mapped to its SeriesArr index. The underlying is read
+                    ' from that entry, not from the file.
+                    mIdx = GetSeriesIdxFromSeriesId(CInt(Val(tmpFld(0))))
+                    If tmpFld(9) = tmpClientCd And SeriesArr(mIdx).AssetId = tmpUnderlyingId Then
+                        OutputStr.Append(tmpFld(0).ToString + "|")
+                        OutputStr.Append(tmpFld(1).ToString + "|")
+                        OutputStr.Append(tmpFld(2).ToString + "|")
+                        OutputStr.Append(tmpFld(3).ToString + "|")
+                        OutputStr.Append("1|")
+                        OutputStr.Append(tmpFld(8).ToString + "|")
+                        OutputStr.Append(tmpFld(4).ToString + "|")
+                        OutputStr.Append(tmpFld(10).ToString + "|")
+                        OutputStr.Append(tmpFld(11).ToString + "|")
+                        OutputStr.Append(tmpFld(5).ToString + "|")
+                        OutputStr.Append(tmpFld(6).ToString + "|")
+                        OutputStr.Append(tmpFld(7).ToString + "|")
+                        OutputStr.Append(tmpFld(9).ToString + "|")
+                        OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    Else
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_ORD.dat", OutputStr.ToString(), True)
         End If
@@ -164,34 +173,37 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                mIdx = GetSeriesIdxFromSeriesId(CInt(Val(tmpFld(0))))
-                If tmpFld(12) = tmpClientCd And SeriesArr(mIdx).AssetId = tmpUnderlyingId Then
-                    OutputStr.Append(tmpFld(0).ToString + "|")
-                    OutputStr.Append(tmpFld(1).ToString + "|")
-                    OutputStr.Append(tmpFld(2).ToString + "|")
-                    OutputStr.Append(tmpFld(3).ToString + "|")
-                    OutputStr.Append(tmpFld(4).ToString + "|")
-                    OutputStr.Append("1|")
-                    OutputStr.Append(tmpFld(5).ToString + "|")
-                    OutputStr.Append(tmpFld(6).ToString + "|")
-                    OutputStr.Append(tmpFld(7).ToString + "|")
-                    OutputStr.Append(tmpFld(8).ToString + "|")
-                    OutputStr.Append(tmpFld(9).ToString + "|")
-                    OutputStr.Append(tmpFld(10).ToString + "|")
-                    OutputStr.Append(tmpFld(11).ToString + "|")
-                    OutputStr.Append(tmpFld(12).ToString + "|")
-                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
-                Else
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    mIdx = GetSeriesIdxFromSeriesId(CInt(Val(tmpFld(0))))
+                    If tmpFld(12) = tmpClientCd And SeriesArr(mIdx).AssetId = tmpUnderlyingId Then
+                        OutputStr.Append(tmpFld(0).ToString + "|")
+                        OutputStr.Append(tmpFld(1).ToString + "|")
+                        OutputStr.Append(tmpFld(2).ToString + "|")
+                        OutputStr.Append(tmpFld(3).ToString + "|")
+                        OutputStr.Append(tmpFld(4).ToString + "|")
+                        OutputStr.Append("1|")
+                        OutputStr.Append(tmpFld(5).ToString + "|")
+                        OutputStr.Append(tmpFld(6).ToString + "|")
+                        OutputStr.Append(tmpFld(7).ToString + "|")
+                        OutputStr.Append(tmpFld(8).ToString + "|")
+                        OutputStr.Append(tmpFld(9).ToString + "|")
+                        OutputStr.Append(tmpFld(10).ToString + "|")
+                        OutputStr.Append(tmpFld(11).ToString + "|")
+                        OutputStr.Append(tmpFld(12).ToString + "|")
+                        OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    Else
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_SL_ORD.dat", OutputStr.ToString(), True)
         End If
@@ -214,31 +226,34 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                If tmpFld.Length > 12 Then
-                    OutputStr.Append(tmpFld(0).ToString + "|")
-                    OutputStr.Append(tmpFld(1).ToString + "|")
-                    OutputStr.Append(tmpFld(2).ToString + "|")
-                    OutputStr.Append(tmpFld(3).ToString + "|")
-                    ' Trim guards the reason text. An Integer's ToString holds no spaces for it to
-                    ' remove.
-                    OutputStr.Append(RetReasonId.ToString.Trim + "|")
-                    OutputStr.Append(tmpFld(8).ToString + "|")
-                    OutputStr.Append(tmpFld(4).ToString + "|")
-                    OutputStr.Append(tmpFld(10).ToString + "|")
-                    OutputStr.Append(tmpFld(11).ToString + "|")
-                    OutputStr.Append(tmpFld(5).ToString + "|")
-                    OutputStr.Append(tmpFld(6).ToString + "|")
-                    OutputStr.Append(tmpFld(7).ToString + "|")
-                    OutputStr.Append(tmpFld(9).ToString + "|")
-                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    If tmpFld.Length > 13 Then
+                        OutputStr.Append(tmpFld(0).ToString + "|")
+                        OutputStr.Append(tmpFld(1).ToString + "|")
+                        OutputStr.Append(tmpFld(2).ToString + "|")
+                        OutputStr.Append(tmpFld(3).ToString + "|")
+                        ' Trim guards the reason text. An Integer's ToString holds no spaces for it to
+                        ' remove.
+                        OutputStr.Append(RetReasonId.ToString.Trim + "|")
+                        OutputStr.Append(tmpFld(8).ToString + "|")
+                        OutputStr.Append(tmpFld(4).ToString + "|")
+                        OutputStr.Append(tmpFld(10).ToString + "|")
+                        OutputStr.Append(tmpFld(11).ToString + "|")
+                        OutputStr.Append(tmpFld(5).ToString + "|")
+                        OutputStr.Append(tmpFld(6).ToString + "|")
+                        OutputStr.Append(tmpFld(7).ToString + "|")
+                        OutputStr.Append(tmpFld(9).ToString + "|")
+                        OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             ' tmp.seldarex is still empty at this point, so this copy clears DL_PEND_ORD.dat.
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_ORD.dat", OutputStr.ToString(), True)
@@ -249,30 +264,33 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                If tmpFld.Length > 12 Then
-                    OutputStr.Append(tmpFld(0).ToString + "|")
-                    OutputStr.Append(tmpFld(1).ToString + "|")
-                    OutputStr.Append(tmpFld(2).ToString + "|")
-                    OutputStr.Append(tmpFld(3).ToString + "|")
-                    OutputStr.Append(tmpFld(4).ToString + "|")
-                    OutputStr.Append(RetReasonId.ToString.Trim + "|")
-                    OutputStr.Append(tmpFld(5).ToString + "|")
-                    OutputStr.Append(tmpFld(6).ToString + "|")
-                    OutputStr.Append(tmpFld(7).ToString + "|")
-                    OutputStr.Append(tmpFld(8).ToString + "|")
-                    OutputStr.Append(tmpFld(9).ToString + "|")
-                    OutputStr.Append(tmpFld(10).ToString + "|")
-                    OutputStr.Append(tmpFld(11).ToString + "|")
-                    OutputStr.Append(tmpFld(12).ToString + "|")
-                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    If tmpFld.Length > 13 Then
+                        OutputStr.Append(tmpFld(0).ToString + "|")
+                        OutputStr.Append(tmpFld(1).ToString + "|")
+                        OutputStr.Append(tmpFld(2).ToString + "|")
+                        OutputStr.Append(tmpFld(3).ToString + "|")
+                        OutputStr.Append(tmpFld(4).ToString + "|")
+                        OutputStr.Append(RetReasonId.ToString.Trim + "|")
+                        OutputStr.Append(tmpFld(5).ToString + "|")
+                        OutputStr.Append(tmpFld(6).ToString + "|")
+                        OutputStr.Append(tmpFld(7).ToString + "|")
+                        OutputStr.Append(tmpFld(8).ToString + "|")
+                        OutputStr.Append(tmpFld(9).ToString + "|")
+                        OutputStr.Append(tmpFld(10).ToString + "|")
+                        OutputStr.Append(tmpFld(11).ToString + "|")
+                        OutputStr.Append(tmpFld(12).ToString + "|")
+                        OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_SL_ORD.dat", OutputStr.ToString(), True)
         End If
@@ -294,34 +312,37 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                ' The test is inverted compared with the other methods: rows that do not match are
-                ' kept first.
-                If tmpFld(9) <> ClientCode Then
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                Else
-                    OutputStr.Append(tmpFld(0).ToString + "|")
-                    OutputStr.Append(tmpFld(1).ToString + "|")
-                    OutputStr.Append(tmpFld(2).ToString + "|")
-                    OutputStr.Append(tmpFld(3).ToString + "|")
-                    OutputStr.Append(RetReasonId.ToString.Trim + "|")
-                    OutputStr.Append(tmpFld(8).ToString + "|")
-                    OutputStr.Append(tmpFld(4).ToString + "|")
-                    OutputStr.Append(tmpFld(10).ToString + "|")
-                    OutputStr.Append(tmpFld(11).ToString + "|")
-                    OutputStr.Append(tmpFld(5).ToString + "|")
-                    OutputStr.Append(tmpFld(6).ToString + "|")
-                    OutputStr.Append(tmpFld(7).ToString + "|")
-                    OutputStr.Append(tmpFld(9).ToString + "|")
-                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    ' The test is inverted compared with the other methods: rows that do not match are
+                    ' kept first.
+                    If tmpFld(9) <> ClientCode Then
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    Else
+                        OutputStr.Append(tmpFld(0).ToString + "|")
+                        OutputStr.Append(tmpFld(1).ToString + "|")
+                        OutputStr.Append(tmpFld(2).ToString + "|")
+                        OutputStr.Append(tmpFld(3).ToString + "|")
+                        OutputStr.Append(RetReasonId.ToString.Trim + "|")
+                        OutputStr.Append(tmpFld(8).ToString + "|")
+                        OutputStr.Append(tmpFld(4).ToString + "|")
+                        OutputStr.Append(tmpFld(10).ToString + "|")
+                        OutputStr.Append(tmpFld(11).ToString + "|")
+                        OutputStr.Append(tmpFld(5).ToString + "|")
+                        OutputStr.Append(tmpFld(6).ToString + "|")
+                        OutputStr.Append(tmpFld(7).ToString + "|")
+                        OutputStr.Append(tmpFld(9).ToString + "|")
+                        OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_ORD.dat", OutputStr.ToString(), True)
         End If
@@ -331,33 +352,36 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                If tmpFld(12) <> ClientCode Then
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                Else
-                    OutputStr.Append(tmpFld(0).ToString + "|")
-                    OutputStr.Append(tmpFld(1).ToString + "|")
-                    OutputStr.Append(tmpFld(2).ToString + "|")
-                    OutputStr.Append(tmpFld(3).ToString + "|")
-                    OutputStr.Append(tmpFld(4).ToString + "|")
-                    OutputStr.Append(RetReasonId.ToString.Trim + "|")
-                    OutputStr.Append(tmpFld(5).ToString + "|")
-                    OutputStr.Append(tmpFld(6).ToString + "|")
-                    OutputStr.Append(tmpFld(7).ToString + "|")
-                    OutputStr.Append(tmpFld(8).ToString + "|")
-                    OutputStr.Append(tmpFld(9).ToString + "|")
-                    OutputStr.Append(tmpFld(10).ToString + "|")
-                    OutputStr.Append(tmpFld(11).ToString + "|")
-                    OutputStr.Append(tmpFld(12).ToString + "|")
-                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    If tmpFld(12) <> ClientCode Then
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    Else
+                        OutputStr.Append(tmpFld(0).ToString + "|")
+                        OutputStr.Append(tmpFld(1).ToString + "|")
+                        OutputStr.Append(tmpFld(2).ToString + "|")
+                        OutputStr.Append(tmpFld(3).ToString + "|")
+                        OutputStr.Append(tmpFld(4).ToString + "|")
+                        OutputStr.Append(RetReasonId.ToString.Trim + "|")
+                        OutputStr.Append(tmpFld(5).ToString + "|")
+                        OutputStr.Append(tmpFld(6).ToString + "|")
+                        OutputStr.Append(tmpFld(7).ToString + "|")
+                        OutputStr.Append(tmpFld(8).ToString + "|")
+                        OutputStr.Append(tmpFld(9).ToString + "|")
+                        OutputStr.Append(tmpFld(10).ToString + "|")
+                        OutputStr.Append(tmpFld(11).ToString + "|")
+                        OutputStr.Append(tmpFld(12).ToString + "|")
+                        OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_SL_ORD.dat", OutputStr.ToString(), True)
         End If
@@ -382,38 +406,41 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(mFile)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                ' Field 7 is the order id. Every row with that id is rewritten, not only the
-                ' first.
-                If tmpFld(7).ToString = OrderId Then
-                    mstr = tmpFld(0).ToString + "|"
-                    mstr = mstr + tmpFld(1).ToString + "|"
-                    ' Fields 2 and 3 become the new quantity and price. Price is taken as an
-                    ' Integer, so no decimal part can be written.
-                    mstr = mstr + PendQty.ToString + "|"
-                    mstr = mstr + Price.ToString + "|"
-                    mstr = mstr + tmpFld(4).ToString + "|"
-                    mstr = mstr + tmpFld(5).ToString + "|"
-                    mstr += "C|"
-                    mstr = mstr + tmpFld(7).ToString + "|"
-                    mstr = mstr + tmpFld(8).ToString + "|"
-                    mstr = mstr + tmpFld(9).ToString + "|"
-                    mstr = mstr + tmpFld(10).ToString + "|"
-                    mstr = mstr + tmpFld(11).ToString + "|"
-                    mstr = mstr + tmpFld(12).ToString + "|"
-                    ' No line break is added here because WriteLine supplies one.
-                    mstr = mstr + tmpFld(13).ToString
-                    wstream.WriteLine(mstr)
-                Else
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    ' Field 7 is the order id. Every row with that id is rewritten, not only the
+                    ' first.
+                    If tmpFld(7).ToString = OrderId Then
+                        mstr = tmpFld(0).ToString + "|"
+                        mstr = mstr + tmpFld(1).ToString + "|"
+                        ' Fields 2 and 3 become the new quantity and price. Price is taken as an
+                        ' Integer, so no decimal part can be written.
+                        mstr = mstr + PendQty.ToString + "|"
+                        mstr = mstr + Price.ToString + "|"
+                        mstr = mstr + tmpFld(4).ToString + "|"
+                        mstr = mstr + tmpFld(5).ToString + "|"
+                        mstr += "C|"
+                        mstr = mstr + tmpFld(7).ToString + "|"
+                        mstr = mstr + tmpFld(8).ToString + "|"
+                        mstr = mstr + tmpFld(9).ToString + "|"
+                        mstr = mstr + tmpFld(10).ToString + "|"
+                        mstr = mstr + tmpFld(11).ToString + "|"
+                        mstr = mstr + tmpFld(12).ToString + "|"
+                        ' No line break is added here because WriteLine supplies one.
+                        mstr = mstr + tmpFld(13).ToString
+                        wstream.WriteLine(mstr)
+                    Else
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             ' The source is replaced only after both streams are closed.
             My.Computer.FileSystem.CopyFile(mFile, fname, True)
         End If
@@ -438,41 +465,44 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(mFileOut)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                ' In the stop-loss layout, field 11 is the order id.
-                If tmpFld(11).ToString = tmpOrderId Then
-                    Dim NewSLOrdStr As String
-                    ' This maps the row into the pending layout. The order id goes to position 7
-                    ' and the client code from field 12 goes to position 9, which is where the
-                    ' pending-file methods look for them. Field 6 becomes "S" and field 12 becomes
-                    ' "N".
-                    NewSLOrdStr = tmpFld(0).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(1).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + OrdQty.ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + NewPrice.ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(6).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(8).ToString + "|"
-                    NewSLOrdStr += "S|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(11).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(5).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(12).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(9).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(10).ToString + "|"
-                    NewSLOrdStr += "N|"
-                    ' vbNewLine is added because this text is appended through the builder, not
-                    ' through WriteLine.
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(13).ToString + vbNewLine
-                    OutputStr.Append(NewSLOrdStr)
-                Else
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    ' In the stop-loss layout, field 11 is the order id.
+                    If tmpFld(11).ToString = tmpOrderId Then
+                        Dim NewSLOrdStr As String
+                        ' This maps the row into the pending layout. The order id goes to position 7
+                        ' and the client code from field 12 goes to position 9, which is where the
+                        ' pending-file methods look for them. Field 6 becomes "S" and field 12 becomes
+                        ' "N".
+                        NewSLOrdStr = tmpFld(0).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(1).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + OrdQty.ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + NewPrice.ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(6).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(8).ToString + "|"
+                        NewSLOrdStr += "S|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(11).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(5).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(12).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(9).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(10).ToString + "|"
+                        NewSLOrdStr += "N|"
+                        ' vbNewLine is added because this text is appended through the builder, not
+                        ' through WriteLine.
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(13).ToString + vbNewLine
+                        OutputStr.Append(NewSLOrdStr)
+                    Else
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             ' The stop-loss file is rewritten before the moved rows are appended to the pending
             ' file. If the second write fails, the order is in neither file.
             My.Computer.FileSystem.CopyFile(mFileOut, fname, True)
@@ -500,36 +530,39 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(mFileOut)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                If tmpFld(11).ToString = tmpOrderId Then
-                    Dim NewSLOrdStr As String
-                    NewSLOrdStr = tmpFld(0).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(1).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(2).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(3).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(4).ToString + "|"
-                    ' This record has 14 fields: fields 0-4, the reason, 5, 6, "N", 8, 9, 11, 12
-                    ' and 13. Fields 7 and 10 are not carried over.
-                    NewSLOrdStr = NewSLOrdStr + RetReasonId.ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(5).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(6).ToString + "|"
-                    NewSLOrdStr += "N|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(8).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(9).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(11).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(12).ToString + "|"
-                    NewSLOrdStr = NewSLOrdStr + tmpFld(13).ToString + vbNewLine
-                    OutputStr.Append(NewSLOrdStr)
-                Else
-                    mstr = Replace(mstr, vbNewLine, "")
-                    wstream.WriteLine(mstr)
-                End If
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    If tmpFld(11).ToString = tmpOrderId Then
+                        Dim NewSLOrdStr As String
+                        NewSLOrdStr = tmpFld(0).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(1).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(2).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(3).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(4).ToString + "|"
+                        ' This record has 14 fields: fields 0-4, the reason, 5, 6, "N", 8, 9, 11, 12
+                        ' and 13. Fields 7 and 10 are not carried over.
+                        NewSLOrdStr = NewSLOrdStr + RetReasonId.ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(5).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(6).ToString + "|"
+                        NewSLOrdStr += "N|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(8).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(9).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(11).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(12).ToString + "|"
+                        NewSLOrdStr = NewSLOrdStr + tmpFld(13).ToString + vbNewLine
+                        OutputStr.Append(NewSLOrdStr)
+                    Else
+                        mstr = Replace(mstr, vbNewLine, "")
+                        wstream.WriteLine(mstr)
+                    End If
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             My.Computer.FileSystem.CopyFile(mFileOut, fname, True)
             ' The record is appended only after the stop-loss file has been rewritten without it.
             My.Computer.FileSystem.WriteAllText(RetOrdFname, OutputStr.ToString(), True)
@@ -564,29 +597,32 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                ' There is no filter, so every row is returned. A row with fewer than 14 fields
-                ' raises an exception before the file is replaced.
-                OutputStr.Append(tmpFld(0).ToString + "|")
-                OutputStr.Append(tmpFld(1).ToString + "|")
-                OutputStr.Append(tmpFld(2).ToString + "|")
-                OutputStr.Append(tmpFld(3).ToString + "|")
-                OutputStr.Append(ReasonId + "|")
-                OutputStr.Append(tmpFld(8).ToString + "|")
-                OutputStr.Append(tmpFld(4).ToString + "|")
-                OutputStr.Append(tmpFld(10).ToString + "|")
-                OutputStr.Append(tmpFld(11).ToString + "|")
-                OutputStr.Append(tmpFld(5).ToString + "|")
-                OutputStr.Append(tmpFld(6).ToString + "|")
-                OutputStr.Append(tmpFld(7).ToString + "|")
-                OutputStr.Append(tmpFld(9).ToString + "|")
-                OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    ' There is no filter, so every row is returned. A row with fewer than 14 fields
+                    ' raises an exception before the file is replaced.
+                    OutputStr.Append(tmpFld(0).ToString + "|")
+                    OutputStr.Append(tmpFld(1).ToString + "|")
+                    OutputStr.Append(tmpFld(2).ToString + "|")
+                    OutputStr.Append(tmpFld(3).ToString + "|")
+                    OutputStr.Append(ReasonId + "|")
+                    OutputStr.Append(tmpFld(8).ToString + "|")
+                    OutputStr.Append(tmpFld(4).ToString + "|")
+                    OutputStr.Append(tmpFld(10).ToString + "|")
+                    OutputStr.Append(tmpFld(11).ToString + "|")
+                    OutputStr.Append(tmpFld(5).ToString + "|")
+                    OutputStr.Append(tmpFld(6).ToString + "|")
+                    OutputStr.Append(tmpFld(7).ToString + "|")
+                    OutputStr.Append(tmpFld(9).ToString + "|")
+                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             ' Nothing was written to tmp.seldarex, so this copy leaves DL_PEND_ORD.dat empty.
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_ORD.dat", OutputStr.ToString(), True)
@@ -597,28 +633,31 @@ Partial Public Class Start
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\tmp.seldarex", "", False)
             rstream = New StreamReader(fname)
             wstream = New StreamWriter(Init.PathStr + "\tmp.seldarex", False)
-            mstr = rstream.ReadLine()
-            Do Until mstr Is Nothing
-                tmpFld = mstr.Split("|")
-                OutputStr.Append(tmpFld(0).ToString + "|")
-                OutputStr.Append(tmpFld(1).ToString + "|")
-                OutputStr.Append(tmpFld(2).ToString + "|")
-                OutputStr.Append(tmpFld(3).ToString + "|")
-                OutputStr.Append(tmpFld(4).ToString + "|")
-                OutputStr.Append(ReasonId + "|")
-                OutputStr.Append(tmpFld(5).ToString + "|")
-                OutputStr.Append(tmpFld(6).ToString + "|")
-                OutputStr.Append(tmpFld(7).ToString + "|")
-                OutputStr.Append(tmpFld(8).ToString + "|")
-                OutputStr.Append(tmpFld(9).ToString + "|")
-                OutputStr.Append(tmpFld(10).ToString + "|")
-                OutputStr.Append(tmpFld(11).ToString + "|")
-                OutputStr.Append(tmpFld(12).ToString + "|")
-                OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+            Try
                 mstr = rstream.ReadLine()
-            Loop
-            rstream.Close()
-            wstream.Close()
+                Do Until mstr Is Nothing
+                    tmpFld = mstr.Split("|")
+                    OutputStr.Append(tmpFld(0).ToString + "|")
+                    OutputStr.Append(tmpFld(1).ToString + "|")
+                    OutputStr.Append(tmpFld(2).ToString + "|")
+                    OutputStr.Append(tmpFld(3).ToString + "|")
+                    OutputStr.Append(tmpFld(4).ToString + "|")
+                    OutputStr.Append(ReasonId + "|")
+                    OutputStr.Append(tmpFld(5).ToString + "|")
+                    OutputStr.Append(tmpFld(6).ToString + "|")
+                    OutputStr.Append(tmpFld(7).ToString + "|")
+                    OutputStr.Append(tmpFld(8).ToString + "|")
+                    OutputStr.Append(tmpFld(9).ToString + "|")
+                    OutputStr.Append(tmpFld(10).ToString + "|")
+                    OutputStr.Append(tmpFld(11).ToString + "|")
+                    OutputStr.Append(tmpFld(12).ToString + "|")
+                    OutputStr.Append(tmpFld(13).ToString + vbNewLine)
+                    mstr = rstream.ReadLine()
+                Loop
+            Finally
+                rstream.Close()
+                wstream.Close()
+            End Try
             File.Copy(Init.PathStr + "\tmp.seldarex", fname, True)
             My.Computer.FileSystem.WriteAllText(Init.PathStr + "\DL_RET_SL_ORD.dat", OutputStr.ToString(), True)
         End If
