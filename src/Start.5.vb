@@ -11,16 +11,18 @@ Partial Public Class Start
 #Region "Print Trade"
 
     Private Sub pdoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        Me.Font = New System.Drawing.Font("Courier New", 7)
+        Dim prnFont As New System.Drawing.Font("Courier New", 7)
 
         Try
             Const marginleft As Integer = 10, marginright As Integer = 10
             Const margintop As Integer = 50, marginbottom As Integer = 50
             Dim intPrintHeight As Integer
             Dim intPrintWidth As Integer
+            Static basePaper As PaperSize
+            If intCurrentChar = 0 OrElse basePaper Is Nothing Then basePaper = Pdoc.DefaultPageSettings.PaperSize
 
-            intPrintHeight = Pdoc.DefaultPageSettings.PaperSize.Height - margintop - marginbottom
-            intPrintWidth = Pdoc.DefaultPageSettings.PaperSize.Width - marginright
+            intPrintHeight = basePaper.Height - margintop - marginbottom
+            intPrintWidth = basePaper.Width - marginright
 
             ' In landscape the printable width and height are swapped before the page size and
             ' text rectangle are built.
@@ -34,7 +36,7 @@ Partial Public Class Start
             Pdoc.DefaultPageSettings.PaperSize = New PaperSize("A4", intPrintWidth, intPrintHeight)
 
             Dim LineCount As Integer
-            LineCount = (intPrintHeight / Me.Font.Height) - 1
+            LineCount = (intPrintHeight / prnFont.Height) - 1
 
             Static intL, intC As Integer
 
@@ -44,16 +46,16 @@ Partial Public Class Start
             ' MeasureString with LineLimit puts in intC how many characters of the remaining text
             ' fit in whole lines on this page. intCurrentChar moves on by that count, so the next
             ' page starts where this one stopped.
-            e.Graphics.MeasureString(Mid(OutStr, intCurrentChar + 1), Me.Font, New SizeF(intPrintWidth, intPrintHeight), strFormat, intC, intL)
+            e.Graphics.MeasureString(Mid(OutStr, intCurrentChar + 1), prnFont, New SizeF(intPrintWidth, intPrintHeight), strFormat, intC, intL)
 
             ' Mid is one-based, so the +1 turns the zero-based offset into a start position.
-            e.Graphics.DrawString(Mid(OutStr, intCurrentChar + 1), Me.Font, Brushes.DarkGreen, rect, strFormat)
+            e.Graphics.DrawString(Mid(OutStr, intCurrentChar + 1), prnFont, Brushes.DarkGreen, rect, strFormat)
 
             intCurrentChar += intC
 
             ' While text is left, another page is requested. At the end the offset is reset to 0,
             ' so the next slip prints from its start.
-            If intCurrentChar < Len(OutStr) - 1 Then
+            If intCurrentChar < Len(OutStr) Then
                 e.HasMorePages = True
             Else
                 e.HasMorePages = False
@@ -65,6 +67,7 @@ Partial Public Class Start
             ' on this page.
             MessageBox.Show("An error occurred while trying to load the document for Print Make sure you currently have access to a printer. A printer must be connected and accessible for Print Preview to work.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
+        prnFont.Dispose()
     End Sub
 
     Public Function SetHeader() As String
@@ -105,34 +108,36 @@ Partial Public Class Start
         ' go in the left BOUGHT FROM block. Any other value leaves the left block empty and fills
         ' the right block.
         If System.Text.Encoding.UTF8.GetString(ReplyArr, 78, 1) = "B" Then
-            OutStr = OutStr + GetNumber(ReplyArr, 34, 4).ToString.Trim
+            OutStr = OutStr + PadR(GetNumber(ReplyArr, 34, 4).ToString.Trim, 10)
 
             ' Price is held in hundredths, e.g. 12345 prints as 123.45.
-            OutStr = OutStr + CStr(GetNumber(ReplyArr, 38, 4) / 100)
-            OutStr = OutStr + GetTrimmedStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 42, 16))
-            OutStr = OutStr + GetTrimmedStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 58, 12))
-            OutStr = OutStr + GetSeriesCode(GetNumber(ReplyArr, 26, 4))
+            OutStr = OutStr + PadL(CStr(GetNumber(ReplyArr, 38, 4) / 100), 10)
+            OutStr = OutStr + PadR(GetTrimmedStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 42, 16)), 10)
+            OutStr = OutStr + PadR(GetTrimmedStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 58, 12)), 20)
+            OutStr = OutStr + PadR(GetSeriesCode(GetNumber(ReplyArr, 26, 4)), 10)
 
-            OutStr = OutStr + ""
-            OutStr = OutStr + ""
-            OutStr = OutStr + ""
+            OutStr = OutStr + PadL("", 10)
+            OutStr = OutStr + PadR("", 10)
+            OutStr = OutStr + PadR("", 10)
+            OutStr = OutStr + PadR("", 20)
 
-            OutStr = OutStr + GetNumber(ReplyArr, 30, 4).ToString.Trim
+            OutStr = OutStr + PadR(GetNumber(ReplyArr, 30, 4).ToString.Trim, 10)
             ' Only characters 12 to 19 of the formatted time string are kept on the slip.
-            OutStr = OutStr + Mid(CStr(GetTimeStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 70, 8), False)), 12, 8)
+            OutStr = OutStr + PadR(Mid(CStr(GetTimeStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 70, 8), False)), 12, 8), 10)
         Else
-            OutStr = OutStr + ""
-            OutStr = OutStr + ""
-            OutStr = OutStr + ""
+            OutStr = OutStr + PadR("", 10)
+            OutStr = OutStr + PadL("", 10)
+            OutStr = OutStr + PadR("", 10)
+            OutStr = OutStr + PadR("", 20)
 
-            OutStr = OutStr + GetTrimmedStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 58, 12))
-            OutStr = OutStr + GetSeriesCode(GetNumber(ReplyArr, 26, 4))
-            OutStr = OutStr + GetNumber(ReplyArr, 34, 4).ToString.Trim
-            OutStr = OutStr + CStr(GetNumber(ReplyArr, 38, 4) / 100)
-            OutStr = OutStr + GetTrimmedStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 42, 16))
+            OutStr = OutStr + PadR(GetSeriesCode(GetNumber(ReplyArr, 26, 4)), 10)
+            OutStr = OutStr + PadL(GetNumber(ReplyArr, 34, 4).ToString.Trim, 10)
+            OutStr = OutStr + PadR(CStr(GetNumber(ReplyArr, 38, 4) / 100), 10)
+            OutStr = OutStr + PadR(GetTrimmedStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 42, 16)), 10)
+            OutStr = OutStr + PadR(GetTrimmedStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 58, 12)), 20)
 
-            OutStr = OutStr + GetNumber(ReplyArr, 30, 4).ToString.Trim
-            OutStr = OutStr + Mid(CStr(GetTimeStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 70, 8), False)), 12, 8)
+            OutStr = OutStr + PadR(GetNumber(ReplyArr, 30, 4).ToString.Trim, 10)
+            OutStr = OutStr + PadR(Mid(CStr(GetTimeStr(System.Text.Encoding.UTF8.GetString(ReplyArr, 70, 8), False)), 12, 8), 10)
         End If
         ' Print raises PrintPage once per page before it returns. The function returns True
         ' whenever Print itself does not throw.
@@ -166,10 +171,10 @@ Partial Public Class Start
                     mwobjNo = FindSeriesId(GetNumberLE(strArr, 12, 4))
                     If DownloadFlag Then
                         ' Average price is TotValue / (TotVol * Multiplier), e.g. 500000 / (100 *
-                        ' 10) = 500. TotVol and Multiplier must both be nonzero, or this line
-                        ' raises an exception.
+                        ' 10) = 500. If TotVol or Multiplier is zero, the average is passed as
+                        ' 0.
                         alertMsg = CheckAlertSetting(MWArr(mwobjNo).SeriesId, CDec(MWArr(mwobjNo).LastTradePrice),
-                        CDec(MWArr(mwobjNo).TotVol), CDec(MWArr(mwobjNo).TotValue / (MWArr(mwobjNo).TotVol * MWArr(mwobjNo).Multiplier)), CDec(MWArr(mwobjNo).TotValue), AudibleFlag)
+                        CDec(MWArr(mwobjNo).TotVol), CDec(If(MWArr(mwobjNo).TotVol * MWArr(mwobjNo).Multiplier = 0, 0, MWArr(mwobjNo).TotValue / (MWArr(mwobjNo).TotVol * MWArr(mwobjNo).Multiplier))), CDec(MWArr(mwobjNo).TotValue), AudibleFlag)
                         If alertMsg.Length > 0 Then
                             ' CheckAlertSetting sets AudibleFlag. MsgBox is modal, so broadcast
                             ' handling waits until the user dismisses it. Every fired alert is
@@ -190,7 +195,7 @@ Partial Public Class Start
                     mwobjNo = FindSeriesDCId(GetNumberLE(strArr, 12, 4))
                     If DownloadFlag Then
                         alertMsg = CheckAlertSetting(MWDCArr(mwobjNo).SeriesId, CDec(MWDCArr(mwobjNo).LastTradePrice),
-                        CDec(MWDCArr(mwobjNo).TotVol), CDec(MWDCArr(mwobjNo).TotValue / (MWDCArr(mwobjNo).TotVol * MWDCArr(mwobjNo).Multiplier)), CDec(MWDCArr(mwobjNo).TotValue), AudibleFlag)
+                        CDec(MWDCArr(mwobjNo).TotVol), CDec(If(MWDCArr(mwobjNo).TotVol * MWDCArr(mwobjNo).Multiplier = 0, 0, MWDCArr(mwobjNo).TotValue / (MWDCArr(mwobjNo).TotVol * MWDCArr(mwobjNo).Multiplier))), CDec(MWDCArr(mwobjNo).TotValue), AudibleFlag)
                         If alertMsg.Length > 0 Then
                             If AudibleFlag Then
                                 MsgBox(alertMsg, MsgBoxStyle.Exclamation)
@@ -232,7 +237,7 @@ Partial Public Class Start
                         mwobjNo = FindSeriesDCId(GetNumberLE(strArr, 16, 4))
                         If DownloadFlag Then
                             alertMsg = CheckAlertSetting(MWDCArr(mwobjNo).SeriesId, CDec(MWDCArr(mwobjNo).LastTradePrice),
-                            CDec(MWDCArr(mwobjNo).TotVol), CDec(MWDCArr(mwobjNo).TotValue / (MWDCArr(mwobjNo).TotVol * MWDCArr(mwobjNo).Multiplier)), CDec(MWDCArr(mwobjNo).TotValue), AudibleFlag)
+                            CDec(MWDCArr(mwobjNo).TotVol), CDec(If(MWDCArr(mwobjNo).TotVol * MWDCArr(mwobjNo).Multiplier = 0, 0, MWDCArr(mwobjNo).TotValue / (MWDCArr(mwobjNo).TotVol * MWDCArr(mwobjNo).Multiplier))), CDec(MWDCArr(mwobjNo).TotValue), AudibleFlag)
                             If alertMsg.Length > 0 Then
                                 If AudibleFlag Then
                                     MsgBox(alertMsg, MsgBoxStyle.Exclamation)
@@ -248,7 +253,7 @@ Partial Public Class Start
                         mwobjNo = FindSeriesId(GetNumberLE(strArr, 16, 4))
                         If DownloadFlag Then
                             alertMsg = CheckAlertSetting(MWArr(mwobjNo).SeriesId, CDec(MWArr(mwobjNo).LastTradePrice),
-                            CDec(MWArr(mwobjNo).TotVol), CDec(MWArr(mwobjNo).TotValue / (MWArr(mwobjNo).TotVol * MWArr(mwobjNo).Multiplier)), CDec(MWArr(mwobjNo).TotValue), AudibleFlag)
+                            CDec(MWArr(mwobjNo).TotVol), CDec(If(MWArr(mwobjNo).TotVol * MWArr(mwobjNo).Multiplier = 0, 0, MWArr(mwobjNo).TotValue / (MWArr(mwobjNo).TotVol * MWArr(mwobjNo).Multiplier))), CDec(MWArr(mwobjNo).TotValue), AudibleFlag)
                             If alertMsg.Length > 0 Then
                                 If AudibleFlag Then
                                     MsgBox(alertMsg, MsgBoxStyle.Exclamation)
@@ -300,6 +305,7 @@ Partial Public Class Start
             .txtMWName.Text = ""
         End With
         frmNew.ShowDialog()
+        frmNew.Dispose()
     End Sub
 
     Private Sub CreatMW()
