@@ -163,16 +163,16 @@ Partial Public Class Start
                             OpenMyMsgBox("Circuit hit", DispStr)
                         Case 7008
                             SeriesId = GetNumberLE(MsgBuff, 8, 4)
-                            ' The Double result is stored into an Integer, which rounds half to
-                            ' even and drops fractions. 1050 becomes 10, and 1150 becomes 12.
-                            Dim NewDprHigh As Integer = GetNumberLE(MsgBuff, 12, 4) / 100
-                            Dim NewDprLow As Integer = GetNumberLE(MsgBuff, 16, 4) / 100
+                            ' The result is kept as a Decimal, so fractions are preserved. 1050
+                            ' becomes 10.5, and 1150 becomes 11.5.
+                            Dim NewDprHigh As Decimal = CDec(GetNumberLE(MsgBuff, 12, 4)) / 100
+                            Dim NewDprLow As Decimal = CDec(GetNumberLE(MsgBuff, 16, 4)) / 100
                             SeriesIndx = FindSeriesArrIndex(SeriesId)
                             If SeriesIndx < 0 OrElse SeriesIndx > UBound(SeriesArr) Then
                                 Exit Select
                             End If
-                            SeriesArr(SeriesIndx).DPRPerc_High = CDec(NewDprHigh)
-                            SeriesArr(SeriesIndx).DPRPerc_Low = CDec(NewDprLow)
+                            SeriesArr(SeriesIndx).DPRPerc_High = NewDprHigh
+                            SeriesArr(SeriesIndx).DPRPerc_Low = NewDprLow
                             DispStr = "Circuit relaxed in " & SeriesArr(SeriesIndx).SeriesCode & "."
                             txtEventLog.Text = GetCorrTime() & "|I|" & DispStr & vbCrLf & txtEventLog.Text
                             WriteToEvenLogFile(GetCorrTime() & "|I|" & DispStr)
@@ -299,7 +299,7 @@ Partial Public Class Start
                 rtbTicker_SP.Refresh()
                 rtbTicker_SP.AppendText(SpotPriceArr(CurrSpotIndx).DispStr)
                 rtbTicker_SP.SelectAll()
-                rtbTicker_SP.SelectionAlignment = HorizontalAlignment.Right Or HorizontalAlignment.Center
+                rtbTicker_SP.SelectionAlignment = HorizontalAlignment.Center
                 rtbTicker_SP.AppendText("    ")
                 rtbTicker_SP.ScrollToCaret()
                 rtbTicker_SP.Refresh()
