@@ -368,7 +368,7 @@ Partial Public Class Start
                         rtbTicker_F.Refresh()
                         rtbTicker_F.AppendText(LogStr)
                         rtbTicker_F.SelectAll()
-                        rtbTicker_F.SelectionAlignment = 3
+                        rtbTicker_F.SelectionAlignment = HorizontalAlignment.Center
                         rtbTicker_F.ForeColor = Color.Black
                         rtbTicker_F.AppendText("    ")
                         rtbTicker_F.ScrollToCaret()
@@ -412,7 +412,7 @@ Partial Public Class Start
                 rtbTicker_SP.Refresh()
                 rtbTicker_SP.AppendText(SpotPriceArr(CurrSpotIndx).DispStr)
                 rtbTicker_SP.SelectAll()
-                rtbTicker_SP.SelectionAlignment = 3
+                rtbTicker_SP.SelectionAlignment = HorizontalAlignment.Center
                 rtbTicker_SP.AppendText("    ")
                 rtbTicker_SP.ScrollToCaret()
                 rtbTicker_SP.Refresh()
@@ -538,16 +538,16 @@ Partial Public Class Start
                 If cnt = 1 Then
                     HeadRow_BCol_G = Val(Str_cl)
                 End If
-                If cnt = 3 Then
+                If cnt = 2 Then
                     HeadRow_BCol_B = Val(Str_cl)
                 End If
-                If cnt = 4 Then
+                If cnt = 3 Then
                     HeadRow_FCol_R = Val(Str_cl)
                 End If
                 If cnt = 4 Then
                     HeadRow_FCol_G = Val(Str_cl)
                 End If
-                If cnt = 6 Then
+                If cnt = 5 Then
                     HeadRow_FCol_B = Val(Str_cl)
                 End If
             Next
@@ -564,16 +564,16 @@ Partial Public Class Start
                 If cnt = 1 Then
                     NRow_BCol_G = Val(Str_cl)
                 End If
-                If cnt = 3 Then
+                If cnt = 2 Then
                     NRow_BCol_B = Val(Str_cl)
                 End If
-                If cnt = 4 Then
+                If cnt = 3 Then
                     NRow_FCol_R = Val(Str_cl)
                 End If
                 If cnt = 4 Then
                     NRow_FCol_G = Val(Str_cl)
                 End If
-                If cnt = 6 Then
+                If cnt = 5 Then
                     NRow_FCol_B = Val(Str_cl)
                 End If
             Next
@@ -589,16 +589,16 @@ Partial Public Class Start
                 If cnt = 1 Then
                     ERow_BCol_G = Val(Str_cl)
                 End If
-                If cnt = 3 Then
+                If cnt = 2 Then
                     ERow_BCol_B = Val(Str_cl)
                 End If
-                If cnt = 4 Then
+                If cnt = 3 Then
                     ERow_FCol_R = Val(Str_cl)
                 End If
                 If cnt = 4 Then
                     ERow_FCol_G = Val(Str_cl)
                 End If
-                If cnt = 6 Then
+                If cnt = 5 Then
                     ERow_FCol_B = Val(Str_cl)
                 End If
             Next
@@ -614,16 +614,16 @@ Partial Public Class Start
                 If cnt = 1 Then
                     SRow_BCol_G = Val(Str_cl)
                 End If
-                If cnt = 3 Then
+                If cnt = 2 Then
                     SRow_BCol_B = Val(Str_cl)
                 End If
-                If cnt = 4 Then
+                If cnt = 3 Then
                     SRow_FCol_R = Val(Str_cl)
                 End If
                 If cnt = 4 Then
                     SRow_FCol_G = Val(Str_cl)
                 End If
-                If cnt = 6 Then
+                If cnt = 5 Then
                     SRow_FCol_B = Val(Str_cl)
                 End If
             Next
@@ -647,7 +647,7 @@ Partial Public Class Start
                     For cnt_cs = 0 To (.SeriesGrid.Sheets(0).Rows.Count - 1)
                         If .SeriesGrid.Sheets(0).Cells(cnt_cs, 4).Text = SelSeriesArr(cnt) Then
                             .SeriesGrid.Sheets(0).Cells(cnt_cs, 0).Value = True
-                        Else
+                        ElseIf cnt = 0 Then
                             .SeriesGrid.Sheets(0).Cells(cnt_cs, 0).Value = False
                         End If
                     Next
@@ -659,7 +659,7 @@ Partial Public Class Start
                 For cnt_cs = 0 To (.ExpGrid.Sheets(0).Rows.Count - 1)
                     If .ExpGrid.Sheets(0).Cells(cnt_cs, 1).Text = colArr(cnt) Then
                         .ExpGrid.Sheets(0).Cells(cnt_cs, 0).Value = True
-                    Else
+                    ElseIf cnt = 0 Then
                         .ExpGrid.Sheets(0).Cells(cnt_cs, 0).Value = False
                     End If
                 Next
