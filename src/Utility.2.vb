@@ -181,11 +181,12 @@ Partial Module Utility
         Next
         fileind += 1
         FN = tFileName & "\MW" & fileind & ".Ini"
-        ' Only one collision is handled. With 3 entries, MW3.Ini is chosen, or MW4.Ini if MW3
-        ' exists, without checking MW4. An empty folder gives MW1.Ini.
-        If IO.File.Exists(FN) = True Then
-            FN = tFileName & "\MW" & fileind + 1 & ".Ini"
-        End If
+        ' Existing names are skipped. With 3 entries, MW3.Ini is chosen, or the next free
+        ' numbered name if MW3 exists. An empty folder gives MW1.Ini.
+        While IO.File.Exists(FN) = True
+            fileind += 1
+            FN = tFileName & "\MW" & fileind & ".Ini"
+        End While
         RtrStr = FN
         Return RtrStr
 
@@ -771,6 +772,7 @@ Partial Module Utility
                 ListArr.Add(FileLine)
                 FileLine = fileStrm.ReadLine()
             End While
+            fileStrm.Close()
 
             For j = 0 To ListArr.Count - 1
                 LineArr = ListArr.Item(j)
@@ -788,7 +790,6 @@ Partial Module Utility
 
             Next
 
-            fileStrm.Close()
             Console.ReadLine()
         End If
 
