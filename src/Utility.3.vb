@@ -287,7 +287,7 @@ Partial Module Utility
 
     ''' <summary>
     ''' Subtracts the filled quantity and releases the order for matching again. A Qty of 0 only
-    ''' clears the flag. It always returns True, even when the update throws.
+    ''' clears the flag. It returns False when the update throws, and True otherwise.
     ''' </summary>
     Function UpdateOrderData(ByVal TranId As Long, ByVal Qty As Integer) As Boolean
         Dim StrQ As String
@@ -296,6 +296,7 @@ Partial Module Utility
         Try
             cmd.ExecuteNonQuery()
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function

@@ -1,7 +1,7 @@
 Partial Module Utility
     ''' <summary>
     ''' Sets or clears the UnderProcessFlag of one spread order; while it is set MatchSpreadOrder
-    ''' skips the order. Like UpdateOrderData it always returns True, even when the update throws.
+    ''' skips the order. Like UpdateOrderData it returns False when the update throws.
     ''' </summary>
     Function UpdateUnderProcessFlag(ByVal TranId As Long, ByVal Flag As Boolean) As Boolean
         Dim cmd As New OleDb.OleDbCommand("UPDATE SpreadOrders SET UnderProcessFlag=@Flag WHERE TranId=@TranId", Init.Cn)
@@ -12,6 +12,7 @@ Partial Module Utility
         Try
             cmd.ExecuteNonQuery()
         Catch ex As Exception
+            Return False
         End Try
         Return True
     End Function
