@@ -504,7 +504,7 @@ Partial Module Utility
             lPB = LTP * (1 - (PB / 100))
             hPB = LTP * (1 + (PB / 100))
             If TickSize <> 0 Then
-                lPB += (TickSize - (lPB Mod TickSize))
+                If lPB Mod TickSize <> 0 Then lPB += (TickSize - (lPB Mod TickSize))
                 hPB -= (hPB Mod TickSize)
             End If
             ' LTP and the tick size are held at 100 times the scale of Price, hence the division
@@ -670,9 +670,9 @@ Partial Module Utility
     Public Function swaps(ByRef lptr As Short) As Boolean
         Dim Temp As Short
         Temp = lptr
-        Dim left As Short = (Temp And &HFF00) >> 8
+        Dim left As Integer = (Temp And &HFF00) >> 8
         left += (Temp And &HFF) << 8
-        lptr = left
+        lptr = CShort(If(left > &H7FFF, left - &H10000, left))
         Return True
     End Function
 End Module
