@@ -650,7 +650,9 @@ Partial Module Utility
     End Function
 
     Public Function GetShort2ByteArrBE(ByVal NumVal As UInt16) As Byte()
-        Return BitConverter.GetBytes(NumVal)
+        Dim ByteArr() As Byte = BitConverter.GetBytes(NumVal)
+        If BitConverter.IsLittleEndian Then Array.Reverse(ByteArr)
+        Return ByteArr
     End Function
 #End Region
 
@@ -762,8 +764,8 @@ Partial Module Utility
         Dim MCorrection As Double
 
         ' PassTime is parsed with the current culture and gets the date part of Date.MinValue.
-        ' Shifting a time back past midnight therefore goes below Date.MinValue and throws.
-        dt = CType(PassTime, Date)
+        ' A day is added so that shifting a time back past midnight stays above Date.MinValue.
+        dt = CType(PassTime, Date).AddDays(1)
 
         If Mid(TCorrection, 2) <> "00:00" Then
             HCorrection = Mid(TCorrection, 2, 2) * IIf(Mid(TCorrection, 1, 1) = "+", 1, -1)
