@@ -39,6 +39,8 @@ Public Class compTCP
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            If sockTimer IsNot Nothing Then sockTimer.Dispose()
+            If tcpSock IsNot Nothing Then tcpSock.Close()
         End If
         MyBase.Dispose(disposing)
     End Sub
@@ -100,7 +102,7 @@ Public Class compTCP
             tcpSock.Connect(ConnIP, ConnPort)
             ' The timer exists only after a successful connect and is left stopped, so
             ' StartReceive must come after Connect.
-            sockTimer = New System.Windows.Forms.Timer
+            If sockTimer Is Nothing Then sockTimer = New System.Windows.Forms.Timer
             sockTimer.Stop()
             sockTimer.Interval = 50
             Return True
@@ -112,8 +114,8 @@ Public Class compTCP
     End Function
 
     Public Function DisConnect() As Boolean
-        sockTimer.Stop()
-        tcpSock.Shutdown(System.Net.Sockets.SocketShutdown.Both)
+        If sockTimer IsNot Nothing Then sockTimer.Stop()
+        If tcpSock.Connected Then tcpSock.Shutdown(System.Net.Sockets.SocketShutdown.Both)
         Return True
     End Function
 
@@ -158,8 +160,9 @@ Public Class compTCP
     End Property
 
     ''' <summary>
-    ''' The timer is stopped while reading and restarted at the end, even when the read raised a
-    ''' SocketException.
+    ''' The timer is stopped while reading and restarted at the end while the socket is connected,
+    ''' even when the read raised a SocketException. An OnDataArrival handler may dispose the
+    ''' component, and its closed socket is not polled again.
     ''' </summary>
     Private Sub ReceiveLoop()
         Dim ReadSize As Integer
@@ -199,7 +202,7 @@ Public Class compTCP
             RecQueue.CQ_Append(MsgArr, ReadSize)
             RaiseEvent OnDataArrival(ReadSize, RecQueue.CQ_Length)
         End If
-        sockTimer.Start()
+        If tcpSock.Connected Then sockTimer.Start()
     End Sub
 
     ''' <summary>
@@ -226,7 +229,7 @@ Public Class compTCP
             RecQueue.CQ_Append(MsgArr, ReadSize)
             RaiseEvent OnDataArrival(ReadSize, RecQueue.CQ_Length)
         End If
-        sockTimer.Start()
+        If tcpSock.Connected Then sockTimer.Start()
     End Sub
 
     Public Sub StartReceive()
