@@ -41,6 +41,7 @@ Public Class compUDP
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            DisConnect()
         End If
         MyBase.Dispose(disposing)
     End Sub
@@ -92,6 +93,7 @@ Public Class compUDP
         Dim ip As IPAddress
         Dim ConnectedNICs As Integer
         Try
+            DisConnect()
             ' Only IPv4 addresses are counted, and the second loop applies the same filter, so
             ' index never passes the array sizes.
             For Each ip In host.AddressList ' Counts the number of connected Network Interfaces
@@ -110,31 +112,34 @@ Public Class compUDP
                 If ip.AddressFamily = Sockets.AddressFamily.InterNetwork Then
                     ' Each socket binds to one interface address and joins the group on that
                     ' interface, so the feed is received on every network interface.
-                    udpSock(index) = New UdpClient(New IPEndPoint(IPAddress.Parse(ip.ToString), ConnPort))
+                    udpSock(index) = New UdpClient()
+                    udpSock(index).Client.SetSocketOption(Sockets.SocketOptionLevel.Socket, Sockets.SocketOptionName.ReuseAddress, True)
+                    udpSock(index).Client.Bind(New IPEndPoint(IPAddress.Parse(ip.ToString), ConnPort))
                     ' Non-blocking is workable because Receive is only called once Available shows
                     ' data.
                     udpSock(index).Client.Blocking = False
                     udpSock(index).Client.ReceiveTimeout = 500
-                    udpSock(index).Client.SetSocketOption(Sockets.SocketOptionLevel.Socket, Sockets.SocketOptionName.ReuseAddress, True)
                     udpSock(index).JoinMulticastGroup(IPAddress.Parse(ConnIP), IPAddress.Parse(ip.ToString))
                     udpSock(index).EnableBroadcast = True
                     udpSock(index).Ttl = 31
                     ' Receive overwrites these endpoints with the sender's address, so the
                     ' starting values only fill the slots.
                     RemoteEP(index) = New IPEndPoint(System.Net.IPAddress.Any, ConnPort)
-                    udpSock_T(index) = New UdpClient(New IPEndPoint(IPAddress.Parse(ip.ToString), ConnPort_T))
+                    udpSock_T(index) = New UdpClient()
+                    udpSock_T(index).Client.SetSocketOption(Sockets.SocketOptionLevel.Socket, Sockets.SocketOptionName.ReuseAddress, True)
+                    udpSock_T(index).Client.Bind(New IPEndPoint(IPAddress.Parse(ip.ToString), ConnPort_T))
                     udpSock_T(index).Client.Blocking = False
                     udpSock_T(index).Client.ReceiveTimeout = 500
-                    udpSock_T(index).Client.SetSocketOption(Sockets.SocketOptionLevel.Socket, Sockets.SocketOptionName.ReuseAddress, True)
                     udpSock_T(index).JoinMulticastGroup(IPAddress.Parse(ConnIP), IPAddress.Parse(ip.ToString))
                     udpSock_T(index).EnableBroadcast = True
                     udpSock_T(index).Ttl = 31
                     RemoteEP_T(index) = New IPEndPoint(IPAddress.Parse(ip.ToString), ConnPort_T)
 
-                    udpSock_S(index) = New UdpClient(New IPEndPoint(IPAddress.Parse(ip.ToString), ConnPort_S))
+                    udpSock_S(index) = New UdpClient()
+                    udpSock_S(index).Client.SetSocketOption(Sockets.SocketOptionLevel.Socket, Sockets.SocketOptionName.ReuseAddress, True)
+                    udpSock_S(index).Client.Bind(New IPEndPoint(IPAddress.Parse(ip.ToString), ConnPort_S))
                     udpSock_S(index).Client.Blocking = False
                     udpSock_S(index).Client.ReceiveTimeout = 500
-                    udpSock_S(index).Client.SetSocketOption(Sockets.SocketOptionLevel.Socket, Sockets.SocketOptionName.ReuseAddress, True)
                     udpSock_S(index).JoinMulticastGroup(IPAddress.Parse(ConnIP), IPAddress.Parse(ip.ToString))
                     udpSock_S(index).EnableBroadcast = True
                     udpSock_S(index).Ttl = 31
@@ -148,6 +153,7 @@ Public Class compUDP
             Return True
         Catch sEx As SocketException
             LastSockErr = sEx
+            DisConnect()
             Return False
         End Try
 
@@ -155,11 +161,13 @@ Public Class compUDP
 
     Public Function DisConnect() As Boolean
         Dim i As Integer
-        sockTimer.Stop()
+        If sockTimer IsNot Nothing Then
+            sockTimer.Stop()
+        End If
         For i = 0 To (udpSock.Length - 1)
-            udpSock(i).Close()
-            udpSock_S(i).Close()
-            udpSock_T(i).Close()
+            If udpSock(i) IsNot Nothing Then udpSock(i).Close()
+            If udpSock_S(i) IsNot Nothing Then udpSock_S(i).Close()
+            If udpSock_T(i) IsNot Nothing Then udpSock_T(i).Close()
         Next
         Return True
     End Function
