@@ -276,9 +276,9 @@ Partial Public Class frmDownload
 
         ' Int drops any partial trailing packet, so only whole HostPacketLen packets are read.
         RepCount = Int(ReplyArr.Length / Init.HostPacketLen)
-        ' 478 is 269 + 209, one packet header plus one record. A reply of that length or shorter
+        ' 478 is 269 + 209, one packet header plus one record. A reply shorter than that
         ' updates nothing.
-        If ReplyArr.Length > 478 Then
+        If ReplyArr.Length >= 478 Then
             For i = 0 To RepCount - 1
                 ' Each packet carries one 209-byte record starting at byte 269 of that packet.
                 Array.Copy(ReplyArr, i * (Init.HostPacketLen) + 269, MktBBODetArr, 0, 209)
@@ -455,7 +455,7 @@ Partial Public Class frmDownload
         ' RepPacketSize_New must not exceed 701 bytes, the size of this buffer, or the copy below
         ' fails.
         Dim MktBBODetArr(700) As Byte
-        RepCount = ReplyArr.Length / (Init.RepPacketSize_New)
+        RepCount = ReplyArr.Length \ (Init.RepPacketSize_New)
 
         FieldStr = ""
         'Read each Entry
@@ -483,7 +483,7 @@ Partial Public Class frmDownload
             Init.MWArr(CtrWin).LowPrice = GetNumber(BBODetArr, 250, 4)
             Init.MWArr(CtrWin).OpenPrice = GetNumber(BBODetArr, 254, 4)
             Init.MWArr(CtrWin).ClosePrice = GetNumber(BBODetArr, 258, 4)
-            Init.MWArr(CtrWin).SeriesOpenPrice = GetNumber(BBODetArr, 254, 4)
+            Init.MWArr(CtrWin).SeriesOpenPrice = GetNumber(BBODetArr, 262, 4)
 
             Init.MWArr(CtrWin).NoOfTrades = GetNumber(BBODetArr, 282, 4)
             Init.MWArr(CtrWin).TotVol = GetNumber(BBODetArr, 286, 4)
