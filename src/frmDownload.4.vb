@@ -250,7 +250,7 @@ Partial Public Class frmDownload
                 ConStr = ConStr & GetNumber(ReplyArr, StartIndex + 4, 4).ToString & "|" 'category
             End If
             If AreAll255(ReplyArr, StartIndex + 8, 4) Then
-                ConStr += "-1|"
+                ConStr += "-1"
             Else
                 ConStr += GetNumber(ReplyArr, StartIndex + 8, 4).ToString 'Setting Value
             End If
