@@ -475,6 +475,8 @@ Partial Public Class frmDownload
 
 		Catch ex As Exception
 		End Try
+
+		NIML_MsgBridge.UMSRouteRegister.Remove(UMSRouteObj)
 	End Function
     ''' <summary>
     ''' Parses a single record: series id at offset 72 and price band at 148, divided by 100 (raw
