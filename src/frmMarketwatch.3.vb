@@ -56,15 +56,26 @@ Partial Public Class frmMarketwatch
 
             '/ setting Curr Idx and Visible Attribute
             strarr = e1.SEL_COLUMNS.Split(",")
+            Dim nextCurrIdx As Integer = 0
+            Dim placed(MWColArr.Length - 1) As Boolean
             For i = 0 To UBound(strarr)
                 ' Each SEL_COLUMNS entry is a column name followed by two characters, the last of
-                ' which is the visibility flag ("1" means visible). The entry's position in the
-                ' list becomes that column's current index. Names not found in MWColArr are
+                ' which is the visibility flag ("1" means visible). Entries found in MWColArr take
+                ' current indices in list order. Names not found in MWColArr, or repeated, are
                 ' skipped.
                 idx = MWArrFindByColName(Strings.Left(strarr(i), strarr(i).Length - 2))
-                If idx <> -1 Then
-                    MWColArr(idx).ColCurrIdx = i
+                If idx <> -1 AndAlso Not placed(idx) Then
+                    MWColArr(idx).ColCurrIdx = nextCurrIdx
                     MWColArr(idx).ColVisible = IIf(Val(Strings.Right(strarr(i), 1)) = 1, True, False)
+                    placed(idx) = True
+                    nextCurrIdx += 1
+                End If
+            Next
+            ' Columns missing from the saved list follow the listed ones.
+            For idx = 0 To MWColArr.Length - 1
+                If Not placed(idx) Then
+                    MWColArr(idx).ColCurrIdx = nextCurrIdx
+                    nextCurrIdx += 1
                 End If
             Next
 
