@@ -242,7 +242,7 @@ Partial Public Class frmMarketwatch
                     UpdateSpreadColor(SelectSprInstrName, CurMWArrId, CurTmpTableId, TouchLineChangeFlag, 4)
                     If Init.EnableSpreadFlag Then
                         UpdateSpreadColor(SelectSprInstrName, CurMWArrId, CurTmpTableId, TouchLineChangeFlag, 6)
-                        UpdateSpreadColor(SelectSprInstrName, CurMWArrId, CurTmpTableId, TouchLineChangeFlag, 7)
+                        UpdateSpreadColor(SelectSprInstrName, CurMWArrId, CurTmpTableId, TouchLineChangeFlag, 5)
                     End If
 
                     UpdateSpreadColor(SelectSprInstrName, CurMWArrId, CurTmpTableId, TouchLineChangeFlag, 7)
