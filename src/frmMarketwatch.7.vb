@@ -267,7 +267,7 @@ lnext:
                 Next
                 tmpMW.WriteSettings()
             End If
-            If tmpMWC.IS_DEFAULT = "Y" Then
+            If Not tmpMWC Is Nothing AndAlso tmpMWC.IS_DEFAULT = "Y" Then
                 With Start
                     Dim ts1 As ToolStripMenuItem
                     Dim i As Integer
