@@ -646,6 +646,24 @@ Partial Module Utility
         End With
     End Sub
 
+    ''' <summary>
+    ''' Text typed into a type-ahead search, made literal inside a DataTable LIKE pattern: the
+    ''' wildcards and brackets are bracketed and a quote is doubled.
+    ''' </summary>
+    Public Function EscapeLikeValue(ByVal s As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In s
+            If c = "*"c OrElse c = "%"c OrElse c = "["c OrElse c = "]"c Then
+                sb.Append("[").Append(c).Append("]")
+            ElseIf c = "'"c Then
+                sb.Append("''")
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString()
+    End Function
+
 #End Region
 
 End Module

@@ -193,7 +193,7 @@ Public Class frmQR_Base
         End If
 
         If tmpTable.Columns(ColName).DataType.Name = "String" Then
-            tmpRow = tmpTable.Select(ColName & " LIKE '" & lblSearch.Text.Replace("'", "''") & "*' ", ColName & " Asc")
+            tmpRow = tmpTable.Select(ColName & " LIKE '" & Utility.EscapeLikeValue(lblSearch.Text) & "*' ", ColName & " Asc")
             Found = tmpRow.Length > 0
             If Found Then
                 MainGrid.Search(0, tmpRow(0).Item(ColName), False, True, False, False, 0, ActCol, MainGrid.Sheets(0).Rows.Count, ActCol, tmpcell, tmpcol)

@@ -276,10 +276,10 @@ Public Class frmQR_FundUtilization
                 If lblSearch.Text.Length > 0 Then
                     lblSearch.Text = Microsoft.VisualBasic.Left(lblSearch.Text, lblSearch.Text.Length - 1)
                     If tmpTable.Columns(tmpColName).DataType.Name = "String" Then
-                        ' String columns are matched by prefix in the table, with quotes doubled
-                        ' for the filter syntax. The first match in ascending order is then looked
+                        ' String columns are matched by prefix in the table, the typed text made
+                        ' literal for the filter syntax. The first match in ascending order is then looked
                         ' up in the active grid column to move the selection.
-                        tmpDatarow = tmpTable.Select(tmpColName & " LIKE '" & lblSearch.Text.Replace("'", "''") & "*' ", tmpColName & " Asc")
+                        tmpDatarow = tmpTable.Select(tmpColName & " LIKE '" & Utility.EscapeLikeValue(lblSearch.Text) & "*' ", tmpColName & " Asc")
                         If tmpDatarow.Length > 0 Then
                             MainGrid.Search(0, CStr(tmpDatarow(0)(tmpColName)), False, True, False, False, 0, MainGrid.Sheets(0).ActiveColumnIndex, MainGrid.Sheets(0).Rows.Count, MainGrid.Sheets(0).ActiveColumnIndex, TmpRow, tmpCol)
                             MainGrid.Sheets(0).ActiveRowIndex = TmpRow
@@ -298,7 +298,7 @@ Public Class frmQR_FundUtilization
 
 
                 If tmpTable.Columns(tmpColName).DataType.Name = "String" Then
-                    tmpDatarow = tmpTable.Select(tmpColName & " LIKE '" & lblSearch.Text.Replace("'", "''") & "*' ", tmpColName & " Asc")
+                    tmpDatarow = tmpTable.Select(tmpColName & " LIKE '" & Utility.EscapeLikeValue(lblSearch.Text) & "*' ", tmpColName & " Asc")
                     If tmpDatarow.Length > 0 Then
                         MainGrid.Search(0, CStr(tmpDatarow(0)(tmpColName)), False, True, False, False, 0, MainGrid.Sheets(0).ActiveColumnIndex, MainGrid.Sheets(0).Rows.Count, MainGrid.Sheets(0).ActiveColumnIndex, TmpRow, tmpCol)
                         MainGrid.Sheets(0).ActiveRowIndex = TmpRow

@@ -388,7 +388,7 @@ Public Class frmQR_SeriesMaster
 
                 If tmpTable.Columns(ColName).DataType.Name = "String" Then
                     ' Same prefix filter as for a typed key, rebuilt from the shortened prefix.
-                    tmpFindRows = tmpTable.Select(ColName & " LIKE '" & lblSearch.Text.Replace("'", "''") & "*' ", ColName & " Asc")
+                    tmpFindRows = tmpTable.Select(ColName & " LIKE '" & Utility.EscapeLikeValue(lblSearch.Text) & "*' ", ColName & " Asc")
                     If tmpFindRows.Length > 0 Then
                         MainGrid.Search(0, tmpFindRows(0).Item(ColName), False, True, False, False, 0, MainGrid.Sheets(0).ActiveColumnIndex, MainGrid.Sheets(0).Rows.Count, MainGrid.Sheets(0).ActiveColumnIndex, tmpInt1, tmpInt2)
                         MainGrid.Sheets(0).ActiveRowIndex = tmpInt1
@@ -409,7 +409,7 @@ Public Class frmQR_SeriesMaster
             ' SeriesCode gives "SeriesCode LIKE 'O''*'", with the quote doubled so it stays inside
             ' the literal. Sorting ascending makes the first hit the smallest matching value. The
             ' grid is then searched for that exact value, in the active column only, from row 0.
-            tmpFindRows = tmpTable.Select(ColName & " LIKE '" & lblSearch.Text.Replace("'", "''") & "*' ", ColName & " Asc")
+            tmpFindRows = tmpTable.Select(ColName & " LIKE '" & Utility.EscapeLikeValue(lblSearch.Text) & "*' ", ColName & " Asc")
             If tmpFindRows.Length > 0 Then
                 MainGrid.Search(0, tmpFindRows(0).Item(ColName), False, True, False, False, 0, MainGrid.Sheets(0).ActiveColumnIndex, MainGrid.Sheets(0).Rows.Count, MainGrid.Sheets(0).ActiveColumnIndex, tmpInt1, tmpInt2)
                 MainGrid.Sheets(0).ActiveRowIndex = tmpInt1
@@ -521,7 +521,7 @@ Public Class frmQR_SeriesMaster
         col = New DataColumn
         col.ColumnName = "Delivery Center"
         col.DataType = Type.GetType("System.String")
-        col.MaxLength = 20
+        col.MaxLength = 50
         tblExport.Columns.Add(col)
 
         col = New DataColumn

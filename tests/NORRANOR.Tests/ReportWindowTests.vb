@@ -76,12 +76,16 @@ Public Class ReportWindowTests
         ProgramFixture.MainForm.AssetViewToolStripMenuItem.PerformClick()
         Dim Window As frmAssetView = Global.NORRANOR.My.MyProject.Forms.frmAssetView
         Assert.True(ProgramFixture.Pump(10000, Function() Window.tmpTable.Rows.Count >= 3))
-        ' A typed "c" as the message loop hands it on: first to PreProcessMessage, then, if not taken there, to the grid.
-        Dim Typed As Message = Message.Create(Window.MainGrid.Handle, &H102, New IntPtr(AscW("c"c)), IntPtr.Zero)
-        If Not Window.MainGrid.PreProcessMessage(Typed) Then Window.MainGrid.WindowTarget.OnMessage(Typed)
-        ProgramFixture.Pump(500)
-        Assert.True(Window.Visible)
-        Assert.Equal("COTTON", Window.MainGrid.Sheets(0).GetText(Window.MainGrid.Sheets(0).ActiveRowIndex, 0))
+        ' A typed "c", then a "[" that no row holds, as the message loop hands them on: first to PreProcessMessage,
+        ' then, if not taken there, to the grid.
+        For Each Key As Char In "c["
+            Dim Typed As Message = Message.Create(Window.MainGrid.Handle, &H102, New IntPtr(AscW(Key)), IntPtr.Zero)
+            If Not Window.MainGrid.PreProcessMessage(Typed) Then Window.MainGrid.WindowTarget.OnMessage(Typed)
+            ProgramFixture.Pump(500)
+            Assert.True(Window.Visible)
+            Assert.Equal("COTTON", Window.MainGrid.Sheets(0).GetText(Window.MainGrid.Sheets(0).ActiveRowIndex, 0))
+        Next
+        Assert.Equal("c", Window.lblSearch.Text)
         Window.Close()
     End Sub
 
