@@ -70,6 +70,8 @@ Public Class frmQR_BDRUtilization
     End Enum
 
     Private Sub frmQR_BDRUtilization_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Lets a query still waiting in btnRefresh_Click leave its loop.
+        ExitFlag = True
         ' Stores the window position that setFormPosition restores in Load.
         getFormPosition(Me)
     End Sub

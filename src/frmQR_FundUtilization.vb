@@ -69,6 +69,8 @@ Public Class frmQR_FundUtilization
     End Enum
     Dim IdxSeriesArr As Integer
     Private Sub frmQR_FundUtilization_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Lets a query still waiting in btnRefresh_Click leave its loop.
+        ExitFlag = True
         ' Saves the window position that setFormPosition restores in Load.
         getFormPosition(Me)
     End Sub
@@ -333,8 +335,7 @@ Public Class frmQR_FundUtilization
         End If
     End Sub
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        ' Setting ExitFlag also stops a refresh wait loop that may be running. Closing by Escape
-        ' or the title bar does not set it.
+        ' Setting ExitFlag also stops a refresh wait loop that may be running.
         ExitFlag = True
         Me.Close()
     End Sub

@@ -82,6 +82,8 @@ Public Class frmQR_TMLimitUtilization
     'Return          : None
     '***************************************************************************************************
     Private Sub frmQR_TMLimitUtilization_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Lets a query still waiting in btnRefresh_Click leave its loop.
+        ExitFlag = True
         Call Utility.getFormPosition(Me)
     End Sub
 
@@ -671,8 +673,8 @@ Public Class frmQR_TMLimitUtilization
             ExitFlag = False
             tmpFlag = False
 
-            ' Waits until ExitFlag is set. Only two things set it: UMSRouteObj_UMSArrived when the
-            ' matching reply arrives, and btnCancel_Click. With neither, this loop keeps running.
+            ' Waits until ExitFlag is set. Only three things set it: UMSRouteObj_UMSArrived when the
+            ' matching reply arrives, btnCancel_Click and FormClosing. With none, this loop keeps running.
             While ExitFlag = False
 
                 If (Me.Tag.GetType().IsArray) Then
