@@ -61,4 +61,5 @@ Partial Class frmOrder
     Friend WithEvents cmbContractCode As System.Windows.Forms.ComboBox
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents cmbProductCode As System.Windows.Forms.ComboBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
 End Class
