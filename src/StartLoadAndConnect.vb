@@ -9,10 +9,10 @@ Partial Public Class Start
     Public Shared ALOTimer As Integer = 15
     Public Shared ALOFlag As Boolean = False
     Public Shared ALOFlag_XML As Boolean = False
-    Public Shared Var1 As Integer = 0
+    Public Shared BCastMsgCount As Integer = 0
     Public Shared Var2 As Integer = 0
-    Public Shared Var3 As Integer = 0
-    Public Shared Var4 As Integer = 0
+    Public Shared MWBCast1707Count As Integer = 0
+    Public Shared MWRowUpdateCount As Integer = 0
     Public Sub New()
 
         ' This call is required by the Windows Form Designer.

@@ -162,9 +162,9 @@ Partial Public Class Start
 
         If DownloadFlag Then            ' means logon has completed from our end.
             ' 7003 messages update MWArr and 1707 messages update MWDCArr. Both kinds are counted
-            ' in Var1 and then queued for later processing.
+            ' in BCastMsgCount and then queued for later processing.
             If UMSType = 7003 Then
-                Var1 = Var1 + 1
+                BCastMsgCount = BCastMsgCount + 1
                 If UpdateMWArr(strArr, mwobjNo) Then
                     ' The series id is read little-endian from offset 12 and used to find the
                     ' entry that was updated.
@@ -190,7 +190,7 @@ Partial Public Class Start
                 PostBCastFetchArr.CQ_Append(strArr, strArr.GetLength(0))
 
             ElseIf UMSType = 1707 Then
-                Var1 = Var1 + 1
+                BCastMsgCount = BCastMsgCount + 1
                 If UpdateMWDCArr(strArr, mwobjNo) Then
                     mwobjNo = FindSeriesDCId(GetNumberLE(strArr, 12, 4))
                     If DownloadFlag Then
@@ -232,7 +232,7 @@ Partial Public Class Start
                 ' In this handler byte 240 chooses between the MWDCArr and MWArr update, and the
                 ' series id is read at offset 16 instead of 12.
                 If strArr(240) = 68 Then
-                    Var1 = Var1 + 1
+                    BCastMsgCount = BCastMsgCount + 1
                     If UpdateMWDCArr(strArr, mwobjNo) Then
                         mwobjNo = FindSeriesDCId(GetNumberLE(strArr, 16, 4))
                         If DownloadFlag Then
@@ -248,7 +248,7 @@ Partial Public Class Start
                     End If
                     PostBCastFetchArr.CQ_Append(strArr, strArr.GetLength(0))
                 Else
-                    Var1 = Var1 + 1
+                    BCastMsgCount = BCastMsgCount + 1
                     If UpdateMWArr(strArr, mwobjNo) Then
                         mwobjNo = FindSeriesId(GetNumberLE(strArr, 16, 4))
                         If DownloadFlag Then

@@ -469,9 +469,9 @@ Partial Public Class frmMarketwatch
         ' Only queues the fetched bytes, with their length. Nothing here parses them.
         UMSPart = BCastRouteObj.Fetch()
         PostBCastFetchArr.CQ_Append(UMSPart, UMSPart.GetLength(0))
-        ' Only messages of type 1707 are counted in Var3.
+        ' Only messages of type 1707 are counted in MWBCast1707Count.
         If UMSType = 1707 Then
-            Start.Var3 = Start.Var3 + 1
+            Start.MWBCast1707Count = Start.MWBCast1707Count + 1
         End If
 
     End Sub

@@ -106,7 +106,7 @@ Partial Public Class frmMarketwatch
             ' Commits the row, so the table keeps no pending edits between quotes.
             SelectCurInstrName(0).AcceptChanges()
 
-            Start.Var4 = Start.Var4 + 1
+            Start.MWRowUpdateCount = Start.MWRowUpdateCount + 1
             Dim SpreadSeriesArr() As Integer
             SpreadSeriesArr = Utility.FindSpreadSeriesArr(Init.SeriesArr(CurMWArrId).SeriesId)
 
