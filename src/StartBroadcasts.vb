@@ -5,7 +5,7 @@ Partial Public Class Start
     Inherits System.Windows.Forms.Form
 
     Private Sub BCastFetchTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BCastFetchTimer.Tick
-        Dim MsgLen As Integer = 512
+        Dim MsgLen As Integer = RepPacketSize
 
         Dim QueueDataBuff() As Byte
         Dim MsgBuff(MsgLen - 1) As Byte

@@ -155,9 +155,9 @@ Partial Public Class Start
             ' (1600-1800 also sits in 1500-1999), so branch order decides the size, and 1600-1800
             ' packets get 512.
             If TransCode >= 1600 And TransCode <= 1800 Or TransCode >= 1100 And TransCode <= 1199 Or TransCode >= 1300 And TransCode <= 1399 Or TransCode = 7500 Then
-                ExpType = 512
+                ExpType = RepPacketSize
             ElseIf TransCode >= 1500 And TransCode <= 1999 Or TransCode >= 2500 And TransCode <= 2999 Or TransCode >= 3500 And TransCode <= 3999 Then
-                ExpType = 700
+                ExpType = RepPacketSize_New
             ElseIf TransCode >= 2001 And TransCode <= 2003 Or TransCode >= 2030 And TransCode <= 2032 Then
                 ExpType = 300
             Else : ExpType = 200

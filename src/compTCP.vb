@@ -215,8 +215,8 @@ Public Class compTCP
         ReadSize = 0
         Try
             If BytesAvaliable > 0 Then
-                If BytesAvaliable > 512 Then ' 512 one full packet
-                    ReadSize = tcpSock.Receive(MsgArr, 512, SocketFlags.None)
+                If BytesAvaliable > RepPacketSize Then ' one full packet
+                    ReadSize = tcpSock.Receive(MsgArr, RepPacketSize, SocketFlags.None)
                 Else
                     ReadSize = tcpSock.Receive(MsgArr)
                 End If

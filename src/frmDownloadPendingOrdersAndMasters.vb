@@ -457,7 +457,7 @@ Partial Public Class frmDownload
         For i = 1 To RecCount
             PackCnt = Int((i - 1) / 6)
             ' Example: i = 7 gives PackCnt 1 and ByteCnt 512, and i = 8 gives 576.
-            ByteCnt = PackCnt * 512 + (i - PackCnt * 6 - 1) * 64
+            ByteCnt = PackCnt * RepPacketSize + (i - PackCnt * 6 - 1) * 64
 
             FileContentStr = FileContentStr & GetNumber(ReplyArr, ByteCnt + 72, 4).ToString & "|"
             FileContentStr = FileContentStr & GetNumber(ReplyArr, ByteCnt + 76, 4).ToString & "|"

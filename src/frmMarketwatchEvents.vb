@@ -28,7 +28,7 @@ Partial Public Class frmMarketwatch
     ''' SeriesIdArr and go back to the grid colours after 20 passes.
     ''' </summary>
     Private Sub BCastFetchTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BCastFetchTimer.Tick
-        Dim MsgLen As Integer = 512
+        Dim MsgLen As Integer = RepPacketSize
         Dim QueueDataBuff() As Byte
         Dim MsgBuff(MsgLen - 1) As Byte
         Dim TickIndx, SeriesId, l As Integer
