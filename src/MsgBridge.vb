@@ -87,7 +87,7 @@ Public Class MsgBridge
         If QLen >= 8 And (Not TCP_MsgRecBusyFlag) Then
             TCP_MsgRecBusyFlag = True
             MsgRecThread = New System.Threading.Thread(AddressOf MsgReceiveLoop)
-            Debug.Print("OnDataArrival: " & "Time: " & CStr(CLng(GetTick)) & " NoBytes: " & NoBytes)
+            Debug.Print("OnDataArrival: " & "Time: " & CStr(GetTick) & " NoBytes: " & NoBytes)
             MsgRecThread.Start()
         End If
     End Sub

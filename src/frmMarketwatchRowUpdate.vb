@@ -101,7 +101,7 @@ Partial Public Class frmMarketwatch
                 LastValArr.Add("AvgTrdPrice", IIf(IsDBNull(SelectCurInstrName(0).Item("AvgTrdPrice")), 0, SelectCurInstrName(0).Item("AvgTrdPrice")))
                 ' For example, TotValue 5000000, TotVol 100 and Multiplier 1 give 5000000 / 10000
                 ' = 500.00. Decimal keeps the rounding exact.
-                SelectCurInstrName(0).Item("AvgTrdPrice") = Math.Round(CDec(CDec(Init.MWArr(CurMWArrId).TotValue) / CDec(Init.MWArr(CurMWArrId).TotVol * 100 * Init.MWArr(CurMWArrId).Multiplier)), 2)
+                SelectCurInstrName(0).Item("AvgTrdPrice") = Math.Round(CDec(Init.MWArr(CurMWArrId).TotValue) / CDec(Init.MWArr(CurMWArrId).TotVol * 100 * Init.MWArr(CurMWArrId).Multiplier), 2)
             End If
             ' Commits the row, so the table keeps no pending edits between quotes.
             SelectCurInstrName(0).AcceptChanges()
