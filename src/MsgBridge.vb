@@ -146,7 +146,7 @@ Public Class MsgBridge
         Dim FoundFlag As Boolean = False
 
         QPtr = ConnNIML_TCP.FetchData(IPDAT, 0)
-        Do While QPtr >= 8 Or PostFetchArr.CQ_Length >= 8
+        Do While QPtr > 0 Or PostFetchArr.CQ_Length >= 8
             If QPtr <> 0 Then
                 PostFetchArr.CQ_Append(IPDAT, IPDAT.GetLength(0))
             End If
@@ -197,28 +197,30 @@ Public Class MsgBridge
                     ElseIf SHLen = 9999 Then
 
                     Else
-                        For j = MsgQueue.Count - 1 To 0 Step -1
-                            MsgNode = CType(MsgQueue(j), tMsgNode)
-                            If Not MsgNode.MsgFormObj Is Nothing Then
-                                If MsgNode.MsgReplyId = SHLen Then
-                                    If MsgNode.AutoRemoveFlag Then
-                                        MsgQueue.RemoveAt(j)
+                        SyncLock MsgQueue
+                            For j = MsgQueue.Count - 1 To 0 Step -1
+                                MsgNode = CType(MsgQueue(j), tMsgNode)
+                                If Not MsgNode.MsgFormObj Is Nothing Then
+                                    If MsgNode.MsgReplyId = SHLen Then
+                                        If MsgNode.AutoRemoveFlag Then
+                                            MsgQueue.RemoveAt(j)
+                                        End If
+                                        MsgNode.MsgFormObj.Tag = CObj(MsgArr)
+                                        ReDim Preserve SocketRcvArr(SocketRcvArr.Length + MsgArr.Length - 1)
+                                        Array.Copy(MsgArr, 0, SocketRcvArr, SocketRcvArr.Length - MsgArr.Length, MsgArr.Length)
                                     End If
-                                    MsgNode.MsgFormObj.Tag = CObj(MsgArr)
-                                    ReDim Preserve SocketRcvArr(SocketRcvArr.Length + MsgArr.Length - 1)
-                                    Array.Copy(MsgArr, 0, SocketRcvArr, SocketRcvArr.Length - MsgArr.Length, MsgArr.Length)
-                                End If
-                            Else
-                                If MsgNode.MsgReplyId = SHLen Then
-                                    FoundFlag = True
-                                    If MsgNode.AutoRemoveFlag Then
-                                        MsgQueue.RemoveAt(j)
+                                Else
+                                    If MsgNode.MsgReplyId = SHLen Then
+                                        FoundFlag = True
+                                        If MsgNode.AutoRemoveFlag Then
+                                            MsgQueue.RemoveAt(j)
+                                        End If
+                                        SpreadMon.OrdReplyArr.CQ_Append(MsgArr, MsgArr.GetLength(0))
+                                        Exit For
                                     End If
-                                    SpreadMon.OrdReplyArr.CQ_Append(MsgArr, MsgArr.GetLength(0))
-                                    Exit For
                                 End If
-                            End If
-                        Next
+                            Next
+                        End SyncLock
                     End If
                 End If
             Else
@@ -299,7 +301,9 @@ Public Class MsgBridge
             MsgNode.MsgReplyId = MsgReplyId
             MsgNode.MsgFormObj = MsgFormObj
             MsgNode.AutoRemoveFlag = ARFlag
-            MsgQueue.Add(MsgNode)
+            SyncLock MsgQueue
+                MsgQueue.Add(MsgNode)
+            End SyncLock
         End If
 
         If EncryptFlag Then
@@ -320,13 +324,15 @@ Public Class MsgBridge
         Dim RetFlag As Boolean
 
         RetFlag = False
-        For j = MsgQueue.Count - 1 To 0 Step -1
-            MsgNode = CType(MsgQueue(j), tMsgNode)
-            If MsgNode.MsgReplyId = MsgId Then
-                MsgQueue.RemoveAt(j)
-                RetFlag = True
-            End If
-        Next
+        SyncLock MsgQueue
+            For j = MsgQueue.Count - 1 To 0 Step -1
+                MsgNode = CType(MsgQueue(j), tMsgNode)
+                If MsgNode.MsgReplyId = MsgId Then
+                    MsgQueue.RemoveAt(j)
+                    RetFlag = True
+                End If
+            Next
+        End SyncLock
 
         RemoveMsgNode = RetFlag
     End Function
@@ -357,6 +363,6 @@ Public Class MsgBridge
     End Sub
 
     Private Sub hbTimer_Tick(ByVal sender As Object, ByVal e As EventArgs)
-        DispatchMsg(HBMsgArr, TAA_MessageTypes.HeartBeat, TAA_MessageTypes.HeartBeat, Nothing)
+        DispatchMsg(CType(HBMsgArr.Clone(), Byte()), TAA_MessageTypes.HeartBeat, TAA_MessageTypes.HeartBeat, Nothing)
     End Sub
 End Class
