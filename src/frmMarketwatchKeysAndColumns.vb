@@ -29,9 +29,9 @@ Partial Public Class frmMarketwatch
             MWBBOSpreadFormRef = New frmMWBBOSpread
             MWBBOSpreadFormRef.MWFormRef = Me
             MWBBOSpreadFormRef.SeriesId = CType(MainGrid.ActiveSheet.Cells(MainGrid.ActiveSheet.ActiveRowIndex, _
-                                                                       MWColArr(2).ColCurrIdx).Value, Integer)
-            MWBBOSpreadFormRef.Multiplier = CType(MainGrid.ActiveSheet.Cells(MainGrid.ActiveSheet.ActiveRowIndex, _
                                                                        MWColArr(27).ColCurrIdx).Value, Integer)
+            MWBBOSpreadFormRef.Multiplier = CType(MainGrid.ActiveSheet.Cells(MainGrid.ActiveSheet.ActiveRowIndex, _
+                                                                       MWColArr(26).ColCurrIdx).Value, Integer)
             ' MdiParent is set before Show so the form opens inside Start. The state is reset to
             ' Normal after Show so it is never shown minimised or maximised.
             MWBBOSpreadFormRef.MdiParent = Start
