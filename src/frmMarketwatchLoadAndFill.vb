@@ -375,7 +375,7 @@ Partial Public Class frmMarketwatch
     Public Function FillGrid() As Boolean
         Dim i As Integer
         Dim k As DataRow
-        Dim MWArrIdx, SavedMWArrIdx, tmpBuyPrice, tmpSellPrice, tmpBuyQty, tmpSellQty, tmpLTP As Integer
+        Dim MWArrIdx, SavedMWArrIdx, SprIdx, tmpBuyPrice, tmpSellPrice, tmpBuyQty, tmpSellQty, tmpLTP As Integer
         Dim tmpBuyPriceFSPL, tmpSellPriceFSPL, tmpBuyQtyFSPL, tmpSellQtyFSPL, tmpLTPFSPL As Integer
         Dim DealTypeDesc As String = ""
         Dim DeliCenter As String = ""
@@ -465,6 +465,10 @@ Partial Public Class frmMarketwatch
             If SeriesArr(i).SeriesType = "S" Then
 
                 SavedMWArrIdx = MWArrIdx
+                ' The near leg gives the tmp values and the far leg the FSPL ones. A spread with no
+                ' leg definition in SpreadSeriesArr keeps its own entry for both.
+                SprIdx = GetSpreadSeriesIndex(SeriesArr(i).SeriesId)
+                If SprIdx >= 0 Then MWArrIdx = FindSeriesId(Init.SpreadSeriesArr(SprIdx).NrMthSeriesId)
                 tmpSellPrice = MWArr(MWArrIdx).SellPrice
                 tmpBuyPrice = MWArr(MWArrIdx).BuyPrice
                 tmpBuyQty = MWArr(MWArrIdx).BuyQty
@@ -473,6 +477,7 @@ Partial Public Class frmMarketwatch
                 ' is treated as 0.
                 tmpLTP = IIf(MWArr(MWArrIdx).NoOfTrades > 0, MWArr(MWArrIdx).LastTradePrice, 0)
 
+                If SprIdx >= 0 Then MWArrIdx = FindSeriesId(Init.SpreadSeriesArr(SprIdx).FrMthSeriesId)
                 tmpSellPriceFSPL = MWArr(MWArrIdx).SellPrice
                 tmpBuyPriceFSPL = MWArr(MWArrIdx).BuyPrice
                 tmpBuyQtyFSPL = MWArr(MWArrIdx).BuyQty

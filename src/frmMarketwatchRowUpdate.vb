@@ -149,14 +149,16 @@ Partial Public Class frmMarketwatch
                     Dim Leg2BuyQty, Leg2SellQty As Integer
                     Dim Leg2LastTradePrice As Integer
 
-                    CurMWArrId = 0
+                    ' The first leg is the spread's near month and the second its far month.
+                    Dim SprIdx As Integer = Utility.GetSpreadSeriesIndex(Init.SeriesArr(SpreadSeriesArr(CurId)).SeriesId)
+                    CurMWArrId = Utility.FindSeriesId(Init.SpreadSeriesArr(SprIdx).NrMthSeriesId)
                     SellPrice = Init.MWArr(CurMWArrId).SellPrice
                     BuyPrice = Init.MWArr(CurMWArrId).BuyPrice
                     BuyQty = Init.MWArr(CurMWArrId).BuyQty
                     SellQty = Init.MWArr(CurMWArrId).SellQty
                     LastTradePrice = IIf(Init.MWArr(CurMWArrId).NoOfTrades > 0, Init.MWArr(CurMWArrId).LastTradePrice, 0)
 
-                    CurMWArrId = 0
+                    CurMWArrId = Utility.FindSeriesId(Init.SpreadSeriesArr(SprIdx).FrMthSeriesId)
                     Leg2SellPrice = Init.MWArr(CurMWArrId).SellPrice
                     Leg2BuyPrice = Init.MWArr(CurMWArrId).BuyPrice
                     Leg2BuyQty = Init.MWArr(CurMWArrId).BuyQty
