@@ -299,10 +299,10 @@ Public Class frmQR_BDRUtilization
                     Me.lblSearch.Text = Microsoft.VisualBasic.Left(Me.lblSearch.Text, Me.lblSearch.Text.Length - 1)
 
                     If tmpTable.Columns(strColumnName).DataType.Name = "String" Then
-                        ' Single quotes are doubled so the prefix cannot break the Select filter
-                        ' string. The ascending sort makes the alphabetically first match the
-                        ' target row.
-                        varDataRow = tmpTable.Select(strColumnName & " LIKE '" & Me.lblSearch.Text.Replace("'", "''") & "*' ", strColumnName & " Asc")
+                        ' The prefix is escaped so a quote, bracket or wildcard cannot break the
+                        ' Select filter string. The ascending sort makes the alphabetically first
+                        ' match the target row.
+                        varDataRow = tmpTable.Select(strColumnName & " LIKE '" & Utility.EscapeLikeValue(Me.lblSearch.Text) & "*' ", strColumnName & " Asc")
                         If varDataRow.Length > 0 Then
                             Me.MainGrid.Search(0, varDataRow(0).Item(strColumnName), False, True, False, False, 0, MainGrid.Sheets(0).ActiveColumnIndex, MainGrid.Sheets(0).Rows.Count, MainGrid.Sheets(0).ActiveColumnIndex, lRow, lColumn)
                             MainGrid.Sheets(0).ActiveRowIndex = lRow
@@ -319,7 +319,7 @@ Public Class frmQR_BDRUtilization
             Case Else
                 Me.lblSearch.Text = Me.lblSearch.Text & e.KeyChar
                 If tmpTable.Columns(strColumnName).DataType.Name = "String" Then
-                    varDataRow = tmpTable.Select(strColumnName & " LIKE '" & Me.lblSearch.Text.Replace("'", "''") & "*' ", strColumnName & " Asc")
+                    varDataRow = tmpTable.Select(strColumnName & " LIKE '" & Utility.EscapeLikeValue(Me.lblSearch.Text) & "*' ", strColumnName & " Asc")
                     If varDataRow.Length > 0 Then
 
                         MainGrid.Search(0, varDataRow(0).Item(strColumnName), False, True, False, False, 0, MainGrid.Sheets(0).ActiveColumnIndex, MainGrid.Sheets(0).Rows.Count, MainGrid.Sheets(0).ActiveColumnIndex, lRow, lColumn)
@@ -677,6 +677,9 @@ Public Class frmQR_BDRUtilization
         Tag = New Button
         'Clearing Socket buffer array before passing it to Bridge
         SocketRcvArr = New Byte() {}
+        ' Reset before sending, so the loop below waits for this request's reply and not a flag
+        ' left from earlier, and a reply notice arriving before the loop is not wiped out.
+        ExitFlag = False
         ' A return equal to SendingArr.Length means every byte was sent. Anything else is treated
         ' as a transmission error, and no wait loop is entered.
         result = NIML_MsgBridge.DispatchMsg(SendingArr, PacketRequestId, PacketReplyId, Me, False, True)
@@ -686,10 +689,6 @@ Public Class frmQR_BDRUtilization
         If result = SendingArr.Length Then
             ' Updating FB control 
             Call UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Warning, "Get BDR Utilization Query Sent, Waiting for Reply !")
-
-            ' Reset after a successful send, so the loop below waits for this request's reply and
-            ' not a flag left from earlier.
-            ExitFlag = False
 
             ' Entering in to loop untill Object Tag change either by Error or Command abort 
             While Not ExitFlag
@@ -734,7 +733,6 @@ Public Class frmQR_BDRUtilization
                 If (UpdateFBStatus(lblReplyImage, lblReplyText, ReplyArr) = Init.eFBStatus.eFBStatus_Success) Then
                     Call saveBDRUtilization(ReplyArr)
                 Else
-                    Call UpdateFBStatus(lblReplyImage, lblReplyText, eFBStatus.eFBStatus_Success, "BDR Utilization Download Query Completed !")
                     ReplyArr = New Byte() {}
                     Call saveBDRUtilization(ReplyArr)
                 End If

@@ -142,9 +142,10 @@ Public Class frmQR_Base
         SendArr = Utility.GetSendArr_New(PacketRequestId)
         Me.Tag = New Button()
         Init.SocketRcvArr = New Byte(-1) {}
+        ' Reset before sending, so a reply notice arriving before the wait loop is not wiped out.
+        ExitFlag = False
         If Init.NIML_MsgBridge.DispatchMsg(SendArr, PacketRequestId, PacketReplyId, Me, False, True) = SendArr.Length Then
             Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Warning, "Get " & Me.Text & " Query Sent, Waiting for Reply !")
-            ExitFlag = False
             While ExitFlag = False
                 Application.DoEvents()
             End While

@@ -616,13 +616,14 @@ Public Class frmQR_FundUtilization
 
         ' Emptied before dispatch so bytes from an earlier request cannot be parsed as this reply.
         Init.SocketRcvArr = New Byte(-1) {}
+        ' Reset before sending, so a reply notice arriving before the wait loop is not wiped out.
+        ExitFlag = False
         ReqSts = Init.NIML_MsgBridge.DispatchMsg(SendArr, PacketRequestId, PacketReplyId, Me, False, True)
 
         ' The request counts as sent only if DispatchMsg reports the full packet length. Anything
         ' else is shown as a transmission error and the grid is left as it was.
         If ReqSts = SendArr.Length Then
             Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Warning, "Get Fund Utilization Query Sent, Waiting for Reply !")
-            ExitFlag = False
             Dim AccumFlag As Boolean = False
 
             ' The wait loop runs until ExitFlag is set, either by UMSArrived seeing the reply id
@@ -656,11 +657,10 @@ Public Class frmQR_FundUtilization
 
             If AccumFlag = True Then
                 ' When the status read from the reply is not success, the grid is emptied rather
-                ' than filled from the reply.
+                ' than filled from the reply, and the reply's status stays shown.
                 If Utility.UpdateFBStatus(lblReplyImage, lblReplyText, AccumReadArr) = Init.eFBStatus.eFBStatus_Success Then
                     saveFundUtilization(AccumReadArr)
                 Else
-                    Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Success, "Fund Utilization Download Query Completed !")
                     AccumReadArr = New Byte(-1) {}
                     saveFundUtilization(AccumReadArr)
                 End If
@@ -743,6 +743,8 @@ Public Class frmQR_FundUtilization
                 ' without trailing spaces.
                 str_Temp = System.Text.Encoding.UTF8.GetString(ReplyArr, offset + 273, 25).Trim
 
+                ' Reset before each lookup: the name is assigned only on a hit.
+                strClientName = ""
                 If Init.dictClientList.TryGetValue(str_Temp, struClientDet) = True Then
                     strClientName = struClientDet.ClientName
                 End If

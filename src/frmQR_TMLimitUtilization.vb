@@ -662,6 +662,8 @@ Public Class frmQR_TMLimitUtilization
         ' Emptied before sending so a reply left from an earlier query is not read as this one. An
         ' empty array after the loop means no reply data came back.
         Init.SocketRcvArr = New Byte(-1) {}
+        ' Reset before sending, so a reply notice arriving before the wait loop is not wiped out.
+        ExitFlag = False
 
         ErrCode = Init.NIML_MsgBridge.DispatchMsg(SendArr, Me.PacketRequestId, Me.PacketReplyId, Me, False, True)
 
@@ -670,7 +672,6 @@ Public Class frmQR_TMLimitUtilization
         If ErrCode = SendArr.Length Then
 
             Call Utility.UpdateFBStatus(lblReplyImage, lblReplyText, Init.eFBStatus.eFBStatus_Warning, "Get TM's Limit Utilization Query Sent, Waiting for Reply !")
-            ExitFlag = False
             tmpFlag = False
 
             ' Waits until ExitFlag is set. Only three things set it: UMSRouteObj_UMSArrived when the

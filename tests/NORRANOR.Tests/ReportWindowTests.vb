@@ -87,6 +87,16 @@ Public Class ReportWindowTests
         Next
         Assert.Equal("c", Window.lblSearch.Text)
         Window.Close()
+        ' The same "[" in BDR Utilization's grid, whose search builds its own filter.
+        ProgramFixture.MainForm.BDRUtilizationToolStripMenuItem.PerformClick()
+        Dim BDR As frmQR_BDRUtilization = Global.NORRANOR.My.MyProject.Forms.frmQR_BDRUtilization
+        Assert.True(ProgramFixture.Pump(10000, Function() BDR.MainGrid.ActiveSheet.RowCount >= 2))
+        Dim Bracket As Message = Message.Create(BDR.MainGrid.Handle, &H102, New IntPtr(AscW("["c)), IntPtr.Zero)
+        If Not BDR.MainGrid.PreProcessMessage(Bracket) Then BDR.MainGrid.WindowTarget.OnMessage(Bracket)
+        ProgramFixture.Pump(500)
+        Assert.True(BDR.Visible)
+        Assert.Equal("", BDR.lblSearch.Text)
+        BDR.Close()
     End Sub
 
     <Fact>
