@@ -667,7 +667,7 @@ Partial Public Class Start
             Dim TokenArr As String() = MarketWatch_Settings.TokenNo.Split(",")
             For cnt = 0 To UBound(TokenArr)
                 For cnt_cs = 0 To (.ColorGrid.Sheets(0).Columns.Count - 1)
-                    .ColorGrid.Sheets(0).Cells(0, cnt_cs).Text = TokenArr(cnt)
+                    If cnt_cs = cnt Then .ColorGrid.Sheets(0).Cells(0, cnt_cs).Text = TokenArr(cnt)
                 Next
             Next
 
