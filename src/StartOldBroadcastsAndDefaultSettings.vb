@@ -666,9 +666,7 @@ Partial Public Class Start
             Next
             Dim TokenArr As String() = MarketWatch_Settings.TokenNo.Split(",")
             For cnt = 0 To UBound(TokenArr)
-                For cnt_cs = 0 To (.ColorGrid.Sheets(0).Columns.Count - 1)
-                    If cnt_cs = cnt Then .ColorGrid.Sheets(0).Cells(0, cnt_cs).Text = TokenArr(cnt)
-                Next
+                If cnt < .ColorGrid.Sheets(0).Columns.Count Then .ColorGrid.Sheets(0).Cells(0, cnt).Text = TokenArr(cnt)
             Next
 
         End With
