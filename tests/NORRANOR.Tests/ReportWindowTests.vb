@@ -76,12 +76,9 @@ Public Class ReportWindowTests
         ProgramFixture.MainForm.AssetViewToolStripMenuItem.PerformClick()
         Dim Window As frmAssetView = Global.NORRANOR.My.MyProject.Forms.frmAssetView
         Assert.True(ProgramFixture.Pump(10000, Function() Window.tmpTable.Rows.Count >= 3))
-        ' A typed "c", then a "[" that no row holds, as the message loop hands them on: first to PreProcessMessage,
-        ' then, if not taken there, to the grid.
+        ' A typed "c", then a "[" that no row holds.
         For Each Key As Char In "c["
-            Dim Typed As Message = Message.Create(Window.MainGrid.Handle, &H102, New IntPtr(AscW(Key)), IntPtr.Zero)
-            If Not Window.MainGrid.PreProcessMessage(Typed) Then Window.MainGrid.WindowTarget.OnMessage(Typed)
-            ProgramFixture.Pump(500)
+            TypeInto(Window.MainGrid, Key)
             Assert.True(Window.Visible)
             Assert.Equal("COTTON", Window.MainGrid.Sheets(0).GetText(Window.MainGrid.Sheets(0).ActiveRowIndex, 0))
         Next
@@ -91,12 +88,17 @@ Public Class ReportWindowTests
         ProgramFixture.MainForm.BDRUtilizationToolStripMenuItem.PerformClick()
         Dim BDR As frmQR_BDRUtilization = Global.NORRANOR.My.MyProject.Forms.frmQR_BDRUtilization
         Assert.True(ProgramFixture.Pump(10000, Function() BDR.MainGrid.ActiveSheet.RowCount >= 2))
-        Dim Bracket As Message = Message.Create(BDR.MainGrid.Handle, &H102, New IntPtr(AscW("["c)), IntPtr.Zero)
-        If Not BDR.MainGrid.PreProcessMessage(Bracket) Then BDR.MainGrid.WindowTarget.OnMessage(Bracket)
-        ProgramFixture.Pump(500)
+        TypeInto(BDR.MainGrid, "["c)
         Assert.True(BDR.Visible)
         Assert.Equal("", BDR.lblSearch.Text)
         BDR.Close()
+    End Sub
+
+    ''' <summary>A key typed into a grid as the message loop hands it on: first to PreProcessMessage, then, if not taken there, to the grid.</summary>
+    Private Shared Sub TypeInto(ByVal Grid As Control, ByVal Key As Char)
+        Dim Typed As Message = Message.Create(Grid.Handle, &H102, New IntPtr(AscW(Key)), IntPtr.Zero)
+        If Not Grid.PreProcessMessage(Typed) Then Grid.WindowTarget.OnMessage(Typed)
+        ProgramFixture.Pump(500)
     End Sub
 
     <Fact>
